@@ -1,0 +1,143 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using System.Runtime.InteropServices;
+
+namespace UTermial
+{
+    class TextBoxEx : TextBox
+    {
+        private const int EM_EXSETSEL = 0x0437;
+        private const int EM_SCROLLCARET = 0x00B7;
+
+        public TextBoxEx()
+            : base()
+        {
+        }
+
+        public int Find(string str, int start, int end, RichTextBoxFinds options)
+        {
+            int textLength = this.TextLength;
+            bool searchMark = true;
+            if (str == null)
+            {
+                throw new ArgumentNullException("str");
+            }
+
+            // annoyingly, end -can- be -one- to promote search from start to end of control
+            if (start < 0 || start > textLength)
+            {
+                throw new ArgumentOutOfRangeException("start", "InvalidBoundArgument");
+            }
+            if (end < -1)
+            {
+                throw new ArgumentOutOfRangeException("end", "RichTextFindEndInvalid");
+            }
+
+            FINDTEXT findTextStruct = new FINDTEXT();
+            findTextStruct.chrg = new CHARRANGE();
+            findTextStruct.lpstrText = str;
+            // An end of -1 means search to the end of the text; for 50 characters, start 10 and
+            // end -1 search the range 10 to 50.
+            if (end == -1)
+            {
+                end = textLength;
+            }
+
+            if (start > end)
+            {
+                throw new ArgumentException("RichTextFindEndInvalid");
+            }
+
+            // In reverse searches the range is handed over with cpMin above cpMax, so the control
+            // searches from end back to start.
+            if ((options & RichTextBoxFinds.Reverse) != RichTextBoxFinds.Reverse)
+            {
+                findTextStruct.chrg.cpMin = start;
+                findTextStruct.chrg.cpMax = end;
+            }
+            else
+            {
+                findTextStruct.chrg.cpMin = end;
+                findTextStruct.chrg.cpMax = start;
+            }
+
+            // sanity check the start and end; ideally we should not set the selection,
+            // as then the direction of the search might influence the selection!
+            if (findTextStruct.chrg.cpMin == findTextStruct.chrg.cpMax)
+            {
+                if ((options & RichTextBoxFinds.Reverse) != RichTextBoxFinds.Reverse)
+                {
+                    findTextStruct.chrg.cpMin = 0;
+                    findTextStruct.chrg.cpMax = -1;
+                }
+                else
+                {
+                    findTextStruct.chrg.cpMin = textLength;
+                    findTextStruct.chrg.cpMax = 0;
+                }
+            }
+
+
+            int flags = 0;
+            if ((options & RichTextBoxFinds.WholeWord) == RichTextBoxFinds.WholeWord)
+            {
+                flags |= NativeMethods.FR_WHOLEWORD;
+            }
+
+            if ((options & RichTextBoxFinds.MatchCase) == RichTextBoxFinds.MatchCase)
+            {
+                flags |= NativeMethods.FR_MATCHCASE;
+            }
+            if ((options & RichTextBoxFinds.NoHighlight) == RichTextBoxFinds.NoHighlight)
+            {
+                searchMark = false;
+            }
+            if ((options & RichTextBoxFinds.Reverse) != RichTextBoxFinds.Reverse)
+            {
+                // Without FR_DOWN the control searches upward, so this flag alone sets the
+                // direction.
+                flags |= NativeMethods.FR_DOWN;
+            }
+
+            int result = (int)ExternInport.SendMessage(new HandleRef(this, this.Handle), NativeMethods.EM_FINDTEXT, flags, findTextStruct);
+            if (result != -1 && searchMark)
+            {
+                CHARRANGE cr = new CHARRANGE();
+                cr.cpMin = result;
+                // Characters of this kind in the text may have no match in the search string, so
+                // the highlight end must step over them rather than use result plus str.Length.
+                char s = 'ـ';
+                string str1 = Text;
+                // This checks only the first str.Length characters from the hit for the character.
+                int s1 = str1.Substring(result, str.Length).IndexOf(s);
+                if (s1 == -1)
+                {
+                    cr.cpMax = result + str.Length;
+                }
+                else
+                {
+                    int i;
+                    int index = result + s1;
+                    for (i = s1; i < str.Length; i++)
+                    {
+                        // Each text character of this kind lines up with no search character, so
+                        // index moves past it before matching the next one.
+                        for (; str1[index] == s && str[i] != s; index++);
+                            index++;
+                    }
+                    cr.cpMax = index;
+                }
+                // The selection is set before EM_SCROLLCARET, which scrolls the caret into view,
+                // so the match is visible.
+                IntPtr p=ExternInport.SendMessage(new HandleRef(this, Handle), EM_EXSETSEL, 0, cr);
+                System.Diagnostics.Debug.Write(p.ToString());
+                ExternInport.SendMessage(new HandleRef(this, Handle), EM_SCROLLCARET, 0, 0);
+            }
+
+            // Returns the start of the match, or -1 when nothing is found, and in that case the
+            // selection is left as it was.
+            return result;
+        }
+    }
+}

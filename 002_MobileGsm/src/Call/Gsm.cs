@@ -1,0 +1,95 @@
+using System;
+using System.Linq;
+using System.Text;
+using System.IO;
+using System.Diagnostics;
+
+namespace Mobile.Gsm.Call
+{
+    public class Gsm
+    {
+        public Gsm()
+        {
+        }
+        #region 私有变量
+
+        private static byte[] buffer = new byte[4096];
+
+        #endregion
+
+        #region 公有方法
+
+        /// <summary>
+        /// Same flow as the instance version, but the buffer is static, so all callers share it.
+        /// Concurrent calls overwrite each other's replies.
+        /// </summary>
+        public static AtCmdResponse Call(Stream stream, string tel)
+        {
+            if (null == stream) throw new ArgumentNullException("stream", "System.IO.Stream 对象不能为null。");
+            if (string.IsNullOrEmpty(tel)) throw new ArgumentNullException("tel", "System.String 对象不能为null。");
+            string temp = new string(new char[] { '\r' });
+            string s = string.Format("ATD{0};{1}", tel, temp);
+            char[] cs = s.ToCharArray();
+            byte[] bytes = new byte[s.Length];
+            int i = 0;
+            foreach (char c in cs)
+            {
+                bytes[i] = Convert.ToByte(c);
+                i++;
+            }
+            AtCmdResponse response = AtCmdResponse.EMPTY;
+            IAsyncResult ar = stream.BeginWrite(bytes, 0, bytes.Length, new AsyncCallback(WriteCallback), stream);
+
+            ar.AsyncWaitHandle.WaitOne();
+
+            // Only a synchronous completion is trusted to have filled the buffer. Otherwise EMPTY
+            // is returned.
+            if (ar.CompletedSynchronously)
+            {
+                MemoryStream memoryStream = new MemoryStream(buffer);
+                // Decodes the full shared buffer, so stale bytes from earlier calls can change the
+                // matched reply.
+                string str = Encoding.ASCII.GetString(memoryStream.ToArray());
+
+                if (str.Length > 0)
+                {
+                    // Reuses the instance class's matching, whose first matching check wins.
+                    response = Mobile.Gsm.Gsm.GetResponseFromStrings(str);
+                }
+            }
+            return response;
+        }
+
+        #endregion
+
+        #region 私有方法
+
+        private static void WriteCallback(IAsyncResult ar)
+        {
+            Stream stream = ar.AsyncState as Stream;
+            if (stream != null)
+            {
+                // 结束异步写操作。
+                stream.EndWrite(ar);
+
+                // 开始读串口上的数据
+                int data = stream.ReadByte();
+                int i = 0;
+                if (-1 != data)
+                {
+                    // Reads to end of stream; a reply longer than 4096 bytes overruns the static
+                    // buffer.
+                    while (-1 != data)
+                    {
+
+                        Debug.WriteLine(data.ToString());
+                        buffer[i] = Convert.ToByte(data);
+                        data = stream.ReadByte();
+                        i++;
+                    }
+                }
+            }
+        }
+                #endregion
+    }
+}

@@ -1,0 +1,14 @@
+Namespace Windows.Forms
+    ''' <summary>
+    ''' 边缘修饰类型
+    ''' </summary>
+    Public Enum BevelStyles
+        ''' <summary>
+        ''' bsNone is 0, so an unset BevelStyles value means no bevel.
+        ''' </summary>
+        bsNone
+        bsLowered
+        bsRaised
+        bsSpace
+    End Enum
+End Namespace
