@@ -597,7 +597,7 @@ Namespace Windows.Forms
                         End Using
                     End Using
                 Else
-                    Using pen As New Drawing.Pen(_displayColor, 0.5F)
+                    Using pen As New Pen(_displayColor, 0.5F)
                         e.Graphics.DrawLines(pen, TemperaturePoints)
                     End Using
                 End If
