@@ -100,7 +100,7 @@ namespace UTermial
                 flags |= NativeMethods.FR_DOWN;
             }
 
-            int result = (int)ExternInport.SendMessage(new HandleRef(this, this.Handle), NativeMethods.EM_FINDTEXT, flags, findTextStruct);
+            int result = FindText(flags, findTextStruct);
             if (result != -1 && searchMark)
             {
                 CHARRANGE cr = new CHARRANGE();
@@ -130,14 +130,41 @@ namespace UTermial
                 }
                 // The selection is set before EM_SCROLLCARET, which scrolls the caret into view,
                 // so the match is visible.
-                IntPtr p=ExternInport.SendMessage(new HandleRef(this, Handle), EM_EXSETSEL, 0, cr);
-                System.Diagnostics.Debug.Write(p.ToString());
-                ExternInport.SendMessage(new HandleRef(this, Handle), EM_SCROLLCARET, 0, 0);
+                Select(cr.cpMin, cr.cpMax - cr.cpMin);
+                ScrollToCaret();
             }
 
             // Returns the start of the match, or -1 when nothing is found, and in that case the
             // selection is left as it was.
             return result;
+        }
+
+        /// <summary>
+        /// Searches the text the way EM_FINDTEXT does: forward over chrg with FR_DOWN, otherwise
+        /// backward from chrg.cpMin down to chrg.cpMax; the start of the match, or -1.
+        /// </summary>
+        private int FindText(int flags, FINDTEXT ft)
+        {
+            string text = Text, str = ft.lpstrText;
+            bool down = (flags & NativeMethods.FR_DOWN) != 0;
+            int low = down ? ft.chrg.cpMin : ft.chrg.cpMax;
+            int high = down ? (ft.chrg.cpMax == -1 ? text.Length : ft.chrg.cpMax) : ft.chrg.cpMin;
+            StringComparison comparison = (flags & NativeMethods.FR_MATCHCASE) != 0 ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
+            for (int n = 0; n <= high - low - str.Length; n++)
+            {
+                int i = down ? low + n : high - str.Length - n;
+                if (string.Compare(text, i, str, 0, str.Length, comparison) == 0
+                    && ((flags & NativeMethods.FR_WHOLEWORD) == 0 || (!IsWordChar(text, i - 1) && !IsWordChar(text, i + str.Length))))
+                {
+                    return i;
+                }
+            }
+            return -1;
+        }
+
+        private static bool IsWordChar(string text, int index)
+        {
+            return index >= 0 && index < text.Length && (char.IsLetterOrDigit(text[index]) || text[index] == '_');
         }
     }
 }

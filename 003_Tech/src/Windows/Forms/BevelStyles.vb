@@ -10,5 +10,10 @@ Namespace Windows.Forms
         bsLowered
         bsRaised
         bsSpace
+        ''' <summary>
+        ''' Names used by the terminal's panels for the same two styles.
+        ''' </summary>
+        Flat = bsNone
+        Lowered = bsLowered
     End Enum
 End Namespace
