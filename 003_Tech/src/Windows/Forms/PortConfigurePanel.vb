@@ -53,8 +53,10 @@ Namespace Windows.Forms
             AddHandler _controlButton.Click, Sub(s, e) RaiseEvent ControlButtonClick(Me, e)
             Controls.Add(lnkOutspread)
             Controls.Add(_controlButton)
-            For Each combo As ComboBox In New ComboBox() {cbPortName, cbBaudRate, cbDataBits, cbParity, cbStopBits, cbHandshake}
-                AddHandler combo.TextChanged, AddressOf OnParameterChanged
+            AddHandler cbPortName.TextChanged, AddressOf OnParameterChanged
+            AddHandler cbBaudRate.TextChanged, AddressOf OnParameterChanged
+            For Each combo As ComboBox In New ComboBox() {cbDataBits, cbParity, cbStopBits, cbHandshake}
+                AddHandler combo.SelectedIndexChanged, AddressOf OnParameterChanged
             Next
             OutspreadPortConfigurePanel(False)
         End Sub
