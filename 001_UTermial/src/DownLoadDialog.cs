@@ -346,6 +346,7 @@ namespace UTermial
 									{
 										isTransfer = true ;
 										seriaPort.Write(new byte[]{this.XMODEM_EOT}, 0, 1) ;   // 发送文件传输结束字符
+										continue ;	//	EOT 之后只等接收方的 ACK, 不再发送数据包
 									}
 									else
 									{

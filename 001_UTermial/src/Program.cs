@@ -8,6 +8,7 @@ namespace UTermial
         [STAThread]
         static void Main()
         {
+            MonoSerialDataReceived.Start();
             Application.Run(new SupperUartTermial());
         }
     }

@@ -552,8 +552,9 @@ namespace UTermial
         /// </summary>
         private void serialPort1_DataReceived(object sender, SerialDataReceivedEventArgs e)
         {
-            // Only character events are handled; end-of-file events are ignored.
-            if ( e.EventType == SerialData.Chars )
+            // Only character events are handled; end-of-file events are ignored. While a download
+            // runs, its dialog reads the port itself.
+            if ( e.EventType == SerialData.Chars && !downloadPanel1.Downloading )
             {
                 try
                 {

@@ -36,7 +36,15 @@ namespace UTermial.Tests
 
         public static object Call(object owner, string name, params object[] args)
         {
-            return owner.GetType().GetMethod(name, Any).Invoke(owner, args);
+            Type type = owner.GetType();
+            MethodInfo method = null;
+            while (method == null && type != null)
+            {
+                method = type.GetMethod(name, Any);
+                type = type.BaseType;
+            }
+            try { return method.Invoke(owner, args); }
+            catch (TargetInvocationException ex) { throw ex.InnerException; }
         }
 
         /// <summary>
@@ -44,11 +52,65 @@ namespace UTermial.Tests
         /// </summary>
         public static SupperUartTermial Open(bool keepSettings = false)
         {
+            MonoSerialDataReceived.Start();
             SupperUartTermial form = new SupperUartTermial();
             if (!keepSettings) File.Delete(SettingsFile(form));
             form.Show();
             Application.DoEvents();
             return form;
+        }
+
+        /// <summary>
+        /// The terminal's end of the virtual serial pair that stubs/with-serial.sh brings up, with
+        /// the device stand-in on the far end.
+        /// </summary>
+        public static string DevicePort
+        {
+            get { return System.Environment.GetEnvironmentVariable("UTERMIAL_PORT") ?? "run the tests through stubs/with-serial.sh"; }
+        }
+
+        public static string DeviceStore
+        {
+            get { return System.Environment.GetEnvironmentVariable("UTERMIAL_STORE"); }
+        }
+
+        /// <summary>
+        /// A main window connected to the device stand-in through the connect menu item.
+        /// </summary>
+        public static SupperUartTermial Connected()
+        {
+            SupperUartTermial form = Open();
+            Get<Tech.Windows.Forms.PortConfigurePanel>(form, "portConfigurePanel1").PortName = DevicePort;
+            Get<ToolStripItem>(form, "tsmiSerialPortConcrol").PerformClick();
+            System.IO.Ports.SerialPort port = Get<System.IO.Ports.SerialPort>(form, "serialPort1");
+            Assert.True(port.IsOpen);
+            // What the device answered to an earlier window is not this one's.
+            System.Threading.Thread.Sleep(200);
+            port.DiscardInBuffer();
+            return form;
+        }
+
+        /// <summary>
+        /// Lets the window run until condition holds, for at most five seconds.
+        /// </summary>
+        public static void WaitFor(Func<bool> condition, Func<string> seen = null)
+        {
+            DateTime end = DateTime.Now.AddSeconds(5);
+            while (!condition() && DateTime.Now < end)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(10);
+            }
+            Assert.True(condition(), seen == null ? null : seen());
+        }
+
+        public static void Type(SupperUartTermial form, string keys)
+        {
+            TextBoxEx text = Get<TextBoxEx>(form, "tbTerminalData");
+            foreach (char key in keys)
+            {
+                Call(text, "OnKeyPress", new KeyPressEventArgs(key));
+            }
         }
 
         public static string SettingsFile(SupperUartTermial form)
@@ -72,7 +134,7 @@ namespace UTermial.Tests
             Exception failure = null;
             timer.Tick += delegate
             {
-                T dialog = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible);
+                T dialog = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && f.Modal);
                 if (dialog == null) return;
                 timer.Stop();
                 try { interact(dialog); }

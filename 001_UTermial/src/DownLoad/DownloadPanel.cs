@@ -43,6 +43,11 @@ namespace UTermial.DownLoad
 		}
 
 		/// <summary>
+		/// 传输对话框运行期间为 true: 这时终端把端口收到的字节留给对话框。
+		/// </summary>
+		internal bool Downloading { get ; private set ; }
+
+		/// <summary>
 		/// 停靠面板的名字
 		/// </summary>
 		public string Name
@@ -192,7 +197,9 @@ namespace UTermial.DownLoad
 					else
 						dlgDownLoad = new UTermial.DownLoadDialog(this.cbFileNames.Text, this.serialPort1) ;				//	直接下载
 					// This call is modal and returns only when the transfer dialog closes.
+					this.Downloading = true ;
 					dlgDownLoad.ShowDialog(this.ParentForm);	//	传输文件
+					this.Downloading = false ;
 					this.lbSelectedFileName.Text = "" ;
 					// ParentForm is null when the panel has no host form, so it must be checked
 					// before use.

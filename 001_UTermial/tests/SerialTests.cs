@@ -1,0 +1,208 @@
+using System;
+using System.IO;
+using System.IO.Ports;
+using System.Linq;
+using System.Windows.Forms;
+using Tech.Windows.Forms;
+using UTermial.ASCII;
+using Xunit;
+using static UTermial.Tests.Terminal;
+
+namespace UTermial.Tests
+{
+    /// <summary>
+    /// The serial jobs (T3 to T8, and clear screen of T10) against the device stand-in at the far
+    /// end of the virtual serial pair.
+    /// </summary>
+    public class SerialTests
+    {
+        static string Shown(SupperUartTermial form)
+        {
+            return Get<TextBoxEx>(form, "tbTerminalData").Text;
+        }
+
+        [Fact]
+        public void ConnectsAndDisconnectsWithTheCountsInTheStatusBar()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                PortConfigurePanel port = Get<PortConfigurePanel>(form, "portConfigurePanel1");
+                Assert.Equal("断开", port.ControlButton.Text);
+                Assert.False(port.Enabled);
+                Assert.True(port.ControlButton.Enabled);
+                Type(form, "ab");
+                WaitFor(() => Shown(form) == "ab");
+                WaitFor(() => Get<ToolStripStatusLabel>(form, "tsslMessage").Text.StartsWith("已连接 00:00:0"));
+                port.ControlButton.PerformClick();
+                Assert.False(Get<SerialPort>(form, "serialPort1").IsOpen);
+                Assert.Equal("断开 接收:2 发送:2", Get<ToolStripStatusLabel>(form, "tsslMessage").Text);
+                Assert.True(port.Enabled);
+            }
+        }
+
+        [Fact]
+        public void APortThatCannotOpenGivesTheErrorAndStaysDisconnected()
+        {
+            using (SupperUartTermial form = Open())
+            {
+                Get<PortConfigurePanel>(form, "portConfigurePanel1").PortName = DevicePort + ".missing";
+                string caption = null;
+                WithModal<Form>(() => Click(form, "tsbSerialPortConcrol"), box => { caption = box.Text; box.Close(); });
+                Assert.Equal("错误 - 连接" + DevicePort + ".missing", caption);
+                Assert.False(Get<SerialPort>(form, "serialPort1").IsOpen);
+                Assert.Equal("连接", Get<ToolStripButton>(form, "tsbSerialPortConcrol").Text);
+            }
+        }
+
+        [Fact]
+        public void ReceivedTextShowsAsTextHexWithNewlinesAndNotWhilePaused()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                Type(form, "A\n");
+                WaitFor(() => Shown(form) == "A\n");
+                Click(form, "tsbBinaryDisplay");
+                Type(form, "A\n");
+                WaitFor(() => Shown(form) == "A\n41 0A ");
+                Click(form, "tsbBinaryDisplay");
+                Get<TextBoxEx>(form, "tbTerminalData").Clear();
+                Get<AsciiSetupPanel>(form, "asciiSetupPanel1").NewLineCharIntoEndOfLine = true;
+                Type(form, "B\r");
+                WaitFor(() => Shown(form) == "B\r\n");
+                Click(form, "tsbPauseDataDisplay");
+                Get<SerialPort>(form, "serialPort1").Write("C");
+                WaitFor(() => Get<long>(form, "RxCounter") == 7);
+                Assert.Equal("B\r\n", Shown(form));
+            }
+        }
+
+        [Fact]
+        public void BackspaceIsAnsweredByTheDeviceAndNotShown()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                Type(form, "xy");
+                WaitFor(() => Shown(form) == "xy");
+                Type(form, "\b");
+                WaitFor(() => Get<long>(form, "TxCounter") == 3);
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(200);
+                Application.DoEvents();
+                Assert.Equal("xy", Shown(form));
+                Assert.Equal(2L, Get<long>(form, "RxCounter"));
+            }
+        }
+
+        [Fact]
+        public void SendPanelSendsTextHexHistoryAndOnItsTimer()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                ManualControlPanel panel = Get<ManualControlPanel>(form, "manualControlPanel1");
+                TextBox buffer = Get<TextBox>(panel, "tbSendBuffer");
+                buffer.Text = "hi";
+                Get<Button>(panel, "bnSend").PerformClick();
+                WaitFor(() => Shown(form) == "hi");
+                Get<CheckBox>(panel, "cbHex").Checked = true;
+                buffer.Text = "41 42 0d";
+                Get<Button>(panel, "bnSend").PerformClick();
+                WaitFor(() => Shown(form) == "hiAB\r");
+
+                buffer.Text = "41 zz";
+                Assert.Throws<FormatException>(() => Get<Button>(panel, "bnSend").PerformClick());
+                Assert.Equal(5L, Get<long>(form, "TxCounter"));
+                ComboBox history = Get<ComboBox>(panel, "cbHistory");
+                Assert.Equal(new[] { "hi", "41 42 0d", "41 zz" }, history.Items.Cast<object>().Select(i => i.ToString()));
+
+                Get<CheckBox>(panel, "cbDirectSend").Checked = true;
+                history.SelectedIndex = 0;
+                WaitFor(() => Shown(form) == "hiAB\rhi");
+                Assert.False(Get<CheckBox>(panel, "cbHex").Checked);
+                Assert.Equal("41 zz", buffer.Text);
+
+                buffer.Text = "t";
+                Get<NumericUpDown>(panel, "nudAutoSendTime").Value = 100;
+                Get<CheckBox>(panel, "cbAutoSend").Checked = true;
+                Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty);
+                WaitFor(() => Shown(form).EndsWith("tt"));
+                Get<CheckBox>(panel, "cbAutoSend").Checked = false;
+                Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty);
+
+                Get<AsciiSetupPanel>(form, "asciiSetupPanel1").DisplayLocalChar = true;
+                Get<TextBoxEx>(form, "tbTerminalData").Clear();
+                Get<Button>(panel, "bnSend").PerformClick();
+                WaitFor(() => Shown(form) == "tt");
+            }
+        }
+
+        [Fact]
+        public void ClearScreenSendsOneBackspacePerCharacterOfTheLastLine()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                Type(form, "ab\rxyz");
+                WaitFor(() => Shown(form) == "ab\rxyz");
+                Get<TextBoxEx>(form, "tbTerminalData").Text = "ab\r\nxyz";
+                long sent = Get<long>(form, "TxCounter");
+                Click(form, "tsbClearScreen");
+                Assert.Equal("", Shown(form));
+                // The device answers each backspace with "\b \b": three of them come back.
+                WaitFor(() => Get<SerialPort>(form, "serialPort1").BytesToRead == 9 || Get<long>(form, "RxCounter") == 6);
+                Assert.Equal("", Shown(form));
+            }
+        }
+
+        [Fact]
+        public void DownloadsAFileDirectlyAndByXmodem()
+        {
+            string file = Path.GetTempFileName();
+            byte[] data = Enumerable.Range(0, 5000).Select(i => (byte)(i * 7)).ToArray();
+            File.WriteAllBytes(file, data);
+            try
+            {
+                using (SupperUartTermial form = Connected())
+                {
+                    UTermial.DownLoad.DownloadPanel panel = Get<UTermial.DownLoad.DownloadPanel>(form, "downloadPanel1");
+                    Click(form, "tsbDownload");
+                    Assert.Same(panel, Get<ToolWindowHost>(form, "toolWindowHost1").SelectedTab.Controls[0]);
+                    ComboBox files = Get<ComboBox>(panel, "cbFileNames");
+                    files.Items.Add(file);
+                    files.SelectedIndex = 0;
+                    Assert.Contains("5000 Bytes", Get<Label>(panel, "lbSelectedFileName").Text);
+                    Get<CheckBox>(panel, "cbAccessional").Checked = true;
+                    Get<Button>(panel, "bnDownload").Enabled = true;
+                    Get<Button>(panel, "bnDownload").PerformClick();
+                    WaitFor(() => Shown(form).Contains("OK 5000"));
+                    Assert.Equal(data, File.ReadAllBytes(Path.Combine(DeviceStore, "direct.bin")));
+
+                    byte[] blocks = data.Take(1280).ToArray();
+                    File.WriteAllBytes(file, blocks);
+                    Get<CheckBox>(panel, "cbXmodem").Checked = true;
+                    Get<Button>(panel, "bnDownload").PerformClick();
+                    WaitFor(() => Shown(form).Contains("OK 1280"), () => Shown(form));
+                    Assert.Equal(blocks, File.ReadAllBytes(Path.Combine(DeviceStore, "xmodem.bin")));
+                }
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+
+        [Fact]
+        public void CaptureInsertsNotesAfterMatchingText()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                CaptionUnitList<CaptionUnit> units = new CaptionUnitList<CaptionUnit>
+                {
+                    new CaptionUnit("OK", CaptionOptions.coContain, CaptionNotes.cnCount),
+                };
+                Set(form, "CaptionUnitLists", units);
+                Click(form, "tsmiCaptionStart");
+                Type(form, "OK\r\n");
+                WaitFor(() => Shown(form).StartsWith("OK\r\n\t捕捉[个数]当前值:1\r\n"));
+            }
+        }
+    }
+}
