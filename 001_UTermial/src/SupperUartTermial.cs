@@ -245,6 +245,7 @@ namespace UTermial
             // on each change.
             tsmiCMCopy.Enabled = tsmiEditCopy.Enabled = !string.IsNullOrEmpty(tbTerminalData.SelectedText);
             tsmiCMPauseDataDisplay.Enabled=tsbPauseDataDisplay.Enabled=tsmiPauseDataDisplay.Enabled = serialPort1.IsOpen;
+            tsmiViewPortConfigurePanel.Checked = portConfigurePanel1.Visible;
             tsmiViewPortConfigureMode.Enabled = tsmiViewPortConfigurePanel.Checked;
         }
 
@@ -385,6 +386,7 @@ namespace UTermial
             {
 
                 toolWindowHost1.ShowToolWindow(portConfigurePanel1);
+                tsmiViewPortConfigurePanel.Checked = portConfigurePanel1.Visible;
                 // The minimum size follows the panel menu item's checked state: 570x466 when
                 // checked, 300x200 otherwise.
                 this.MinimumSize = tsmiViewPortConfigurePanel.Checked ? new Size(570, 466) : new Size(300, 200);
@@ -566,6 +568,10 @@ namespace UTermial
                     int bufferLength = serialPort1.BytesToRead;
                     byte[] buffer = new byte[bufferLength];
                     serialPort1.Read(buffer, 0, bufferLength);
+                    if (asciiSetupPanel1.ConvertASCII)
+                    {
+                        for (int i = 0; i < bufferLength; i++) buffer[i] &= 0x7F;
+                    }
                     string data = serialPort1.Encoding.GetString(buffer);
 
                     // A chunk holding a backspace is dropped whole: it is not shown and not added
@@ -597,8 +603,7 @@ namespace UTermial
                                     string text = unit.Captioned(originalText);
                                     if (text.Length > 0)
                                     {
-                                        int index = data.IndexOf(unit.Text);
-                                        data = data.Insert(index + originalText.Length, text);
+                                        data = data.Insert(originalText.Length, text);
                                     }
                                 }
                             }
@@ -684,6 +689,10 @@ namespace UTermial
                 }
                 else
                 {
+                    if (this.asciiSetupPanel1.NewLineCharByEndOfLine)
+                    {
+                        text += serialPort1.NewLine;
+                    }
                     // TxCounter counts characters of text, not the encoded bytes actually written.
                     TxCounter += text.Length;
                     serialPort1.Write(text);

@@ -190,18 +190,77 @@ namespace UTermial.Tests
         }
 
         [Fact]
-        public void CaptureInsertsNotesAfterMatchingText()
+        public void WhileADownloadRunsTheTerminalLeavesThePortToIt()
         {
             using (SupperUartTermial form = Connected())
             {
-                CaptionUnitList<CaptionUnit> units = new CaptionUnitList<CaptionUnit>
+                UTermial.DownLoad.DownloadPanel panel = Get<UTermial.DownLoad.DownloadPanel>(form, "downloadPanel1");
+                SerialPort port = Get<SerialPort>(form, "serialPort1");
+                Set(panel, "<Downloading>k__BackingField", true);
+                Type(form, "C");
+                WaitFor(() => port.BytesToRead == 1);
+                for (int i = 0; i < 10; i++) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+                Assert.Equal(1, port.BytesToRead);
+                Assert.Equal("", Shown(form));
+                Set(panel, "<Downloading>k__BackingField", false);
+                WaitFor(() => Shown(form) == "C");
+            }
+        }
+
+        [Fact]
+        public void CaptureInsertsTimeCountAndLengthNotesAfterTheReceivedText()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                Set(form, "CaptionUnitLists", new CaptionUnitList<CaptionUnit>
                 {
-                    new CaptionUnit("OK", CaptionOptions.coContain, CaptionNotes.cnCount),
-                };
-                Set(form, "CaptionUnitLists", units);
+                    new CaptionUnit("OK", CaptionOptions.coContain, CaptionNotes.cnTime),
+                    new CaptionUnit("OK", CaptionOptions.coBackMatch, CaptionNotes.cnLength),
+                    new CaptionUnit("xx", CaptionOptions.coFrontMatch, CaptionNotes.cnCount),
+                    new CaptionUnit("ERR", CaptionOptions.coContain, CaptionNotes.cnCount),
+                });
                 Click(form, "tsmiCaptionStart");
-                Type(form, "OK\r\n");
-                WaitFor(() => Shown(form).StartsWith("OK\r\n\t捕捉[个数]当前值:1\r\n"));
+                Get<SerialPort>(form, "serialPort1").Write("xxOK");
+                WaitFor(() => Get<long>(form, "RxCounter") == 4, () => Shown(form));
+                Assert.Matches(@"^xxOK\t捕捉\[个数\]当前值:\d+\r\n\t捕捉\[长度\]当前值:4\r\n\t捕捉\[记时\]当前值:.+\r\n$", Shown(form));
+            }
+        }
+
+        [Fact]
+        public void SevenBitAndLineEndOptionsTakeEffect()
+        {
+            using (SupperUartTermial form = Connected())
+            {
+                ManualControlPanel panel = Get<ManualControlPanel>(form, "manualControlPanel1");
+                AsciiSetupPanel ascii = Get<AsciiSetupPanel>(form, "asciiSetupPanel1");
+                ascii.NewLineCharByEndOfLine = true;
+                Get<TextBox>(panel, "tbSendBuffer").Text = "hi";
+                Get<Button>(panel, "bnSend").PerformClick();
+                WaitFor(() => Shown(form) == "hi\n", () => Shown(form));
+
+                ascii.ConvertASCII = true;
+                Get<CheckBox>(panel, "cbHex").Checked = true;
+                Get<TextBox>(panel, "tbSendBuffer").Text = "C1";
+                Get<Button>(panel, "bnSend").PerformClick();
+                WaitFor(() => Shown(form) == "hi\nA", () => Shown(form));
+            }
+        }
+
+        [Fact]
+        public void ThePortModeMenuIsUsableWhileThePortPanelIsShown()
+        {
+            using (SupperUartTermial form = Open())
+            {
+                ToolStripMenuItem mode = Get<ToolStripMenuItem>(form, "tsmiViewPortConfigureMode");
+                Click(form, "tsmiViewPortConfigurePanel");
+                Assert.True(Get<ToolStripMenuItem>(form, "tsmiViewPortConfigurePanel").Checked);
+                Assert.Equal(new System.Drawing.Size(570, 466), form.MinimumSize);
+                Application.RaiseIdle(EventArgs.Empty);
+                Assert.True(mode.Enabled);
+                Click(form, "tsmiViewAsciiSetup");
+                Application.RaiseIdle(EventArgs.Empty);
+                Assert.False(mode.Enabled);
+                Assert.False(Get<ToolStripMenuItem>(form, "tsmiViewPortConfigurePanel").Checked);
             }
         }
     }

@@ -84,7 +84,8 @@ namespace UTermial.Tests
             Get<ToolStripItem>(form, "tsmiSerialPortConcrol").PerformClick();
             System.IO.Ports.SerialPort port = Get<System.IO.Ports.SerialPort>(form, "serialPort1");
             Assert.True(port.IsOpen);
-            // What the device answered to an earlier window is not this one's.
+            // A fresh line at the device; what it answered to an earlier window is not this one's.
+            port.Write("\r");
             System.Threading.Thread.Sleep(200);
             port.DiscardInBuffer();
             return form;
