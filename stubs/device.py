@@ -4,9 +4,9 @@
 It sits on one end of the virtual serial pair and
 - echoes every byte it receives, and answers a backspace with backspace, space, backspace;
 - after the download command (the terminal's default "comload" and a carriage return) takes the
-  file: if the sender starts at once, the direct download (a 4-byte little-endian length that is
-  the file's length + 6, the data, then the 16-bit little-endian sum of the data bytes), checked
-  and kept as STORE/direct.bin; if the sender waits for the receiver, XMODEM-CRC, handed to
+  file: if the sender starts within 3 s, the direct download (a 4-byte little-endian length that
+  is the file's length + 6, the data, then the 16-bit little-endian sum of the data bytes),
+  checked and kept as STORE/direct.bin; if the sender waits for the receiver, XMODEM-CRC, handed to
   lrzsz's rx, which keeps it as STORE/xmodem.bin. Each ends with a line "OK <bytes>" or "ERROR".
 It makes the file STORE/ready once it listens.
 Usage: device.py PORT STORE
@@ -81,7 +81,7 @@ def main():
             line += byte
             continue
         if line.strip() == COMMAND:
-            head = port.read(4, 1.0)
+            head = port.read(4, 3.0)
             result = direct(port, head, store) if head else xmodem(port, store)
             port.write(b"\r\n" + result + b"\r\n")
         line = b""
