@@ -143,12 +143,13 @@ namespace UTermial.Tests
                 Type(form, "ab\rxyz");
                 WaitFor(() => Shown(form) == "ab\rxyz");
                 Get<TextBoxEx>(form, "tbTerminalData").Text = "ab\r\nxyz";
-                long sent = Get<long>(form, "TxCounter");
-                Click(form, "tsbClearScreen");
+                Get<ToolStripButton>(form, "tsbClearScreen").PerformClick();
                 Assert.Equal("", Shown(form));
-                // The device answers each backspace with "\b \b": three of them come back.
-                WaitFor(() => Get<SerialPort>(form, "serialPort1").BytesToRead == 9 || Get<long>(form, "RxCounter") == 6);
-                Assert.Equal("", Shown(form));
+                // Nothing reads the port until the window runs again: the device's answers to the
+                // three backspaces, "\b \b" each, are all there is.
+                System.Threading.Thread.Sleep(300);
+                SerialPort port = Get<SerialPort>(form, "serialPort1");
+                Assert.Equal("\b \b\b \b\b \b", port.ReadExisting());
             }
         }
 

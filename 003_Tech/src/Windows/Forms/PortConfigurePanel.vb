@@ -47,6 +47,7 @@ Namespace Windows.Forms
             AddRow(5, "握手:", cbHandshake, True)
             lnkOutspread.AutoSize = True
             AddHandler lnkOutspread.LinkClicked, Sub(s, e) OutspreadPortConfigurePanel(Not _isOutspread)
+            _controlButton.Text = "连接"
             _controlButton.Image = MiniTools.Properties.Resources.port1
             _controlButton.TextImageRelation = TextImageRelation.ImageBeforeText
             _controlButton.Size = New Size(90, 26)
