@@ -28,15 +28,22 @@ Public Class ControlTests
         End Using
     End Sub
 
+    Private Shared Function Snapshot(ByVal control As Control) As Bitmap
+        Dim bmp As New Bitmap(control.Width, control.Height)
+        control.DrawToBitmap(bmp, New Rectangle(Point.Empty, control.Size))
+        Return bmp
+    End Function
+
     <Fact>
-    Public Sub StatusLedKeepsItsStatus()
+    Public Sub StatusLedLightsGreenWhenRunningAndRedOnError()
         Dim led As New Tech.Windows.Forms.StatusLed.StatusLed()
         Using Shown(led)
-            For Each status As LedStatus In [Enum].GetValues(GetType(LedStatus))
-                led.Status = status
-                led.Refresh()
-                Assert.Equal(status, led.Status)
-            Next
+            led.Status = LedStatus.lsRun
+            Dim centre As Color = Snapshot(led).GetPixel(10, 10)
+            Assert.True(centre.G > centre.R)
+            led.Status = LedStatus.lsError
+            centre = Snapshot(led).GetPixel(10, 10)
+            Assert.True(centre.R > centre.G)
         End Using
     End Sub
 
@@ -60,29 +67,34 @@ Public Class ControlTests
     End Sub
 
     <Fact>
-    Public Sub TextLineDrawsItsTextInEachStyle()
-        Dim line As New TextLine() With {.Text = "标题", .Size = New Size(200, 20)}
+    Public Sub TextLineDrawsAGrooveWhenLoweredAndARidgeOtherwise()
+        Dim line As New TextLine() With {.Text = "标题", .Size = New Size(200, 30)}
         Using Shown(line)
-            For Each style As BevelStyles In New BevelStyles() {BevelStyles.bsLowered, BevelStyles.bsRaised}
-                line.Style = style
-                Using bmp As New Bitmap(200, 20)
-                    line.DrawToBitmap(bmp, New Rectangle(0, 0, 200, 20))
-                End Using
-            Next
-            Assert.Equal("标题", line.Text)
+            Dim y As Integer = line.Font.Height \ 2
+            line.Style = BevelStyles.bsLowered
+            Dim groove As Bitmap = Snapshot(line)
+            Assert.Equal(Color.Gray.ToArgb(), groove.GetPixel(190, y).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), groove.GetPixel(190, y + 1).ToArgb())
+            line.Style = BevelStyles.bsRaised
+            Dim ridge As Bitmap = Snapshot(line)
+            Assert.Equal(Color.White.ToArgb(), ridge.GetPixel(190, y).ToArgb())
+            Assert.Equal(Color.Gray.ToArgb(), ridge.GetPixel(190, y + 1).ToArgb())
         End Using
     End Sub
 
     <Fact>
-    Public Sub TemperatureGridDrawsItsCurve()
+    Public Sub TemperatureGridKeepsAMarginAroundItsReadingsAndDrawsThem()
         Dim grid As New TemperatureGrid() With {.Size = New Size(300, 200)}
         Using Shown(grid)
-            grid.Temperature = 25.0F
+            grid.BeginInit()
+            grid.EndInit()
+            grid.RealTemperature = 50.0F
+            Assert.Equal(55.0F, grid.DisplayMaxTemperature)
+            grid.RealTemperature = 5.0F
+            Assert.Equal(0.0F, grid.DisplayMinTemperature)
+            Assert.Throws(Of ArgumentException)(Sub() grid.DisplayMinTemperature = 60.0F)
             grid.ClosedCurve = True
-            Using bmp As New Bitmap(300, 200)
-                grid.DrawToBitmap(bmp, New Rectangle(0, 0, 300, 200))
-            End Using
-            Assert.Equal(25.0F, grid.Temperature)
+            Snapshot(grid).Dispose()
         End Using
     End Sub
 
