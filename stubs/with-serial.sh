@@ -6,6 +6,7 @@
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 work=$(mktemp -d /tmp/utermial.XXXXXX)
+trap 'kill ${device:-} ${pair:-} 2>/dev/null || true; rm -rf "$work"' EXIT
 export UTERMIAL_PORT=$work/ttyV0 UTERMIAL_STORE=$work
 gcc -shared -fPIC -o "$work/ptyshim.so" "$here/ptyshim.c" -ldl
 socat pty,raw,echo=0,link="$work/ttyV0" pty,raw,echo=0,link="$work/ttyV1" &
@@ -14,6 +15,5 @@ for _ in $(seq 50); do [ -e "$work/ttyV1" ] && break; sleep 0.1; done
 python3 "$here/device.py" "$work/ttyV1" "$work" &
 device=$!
 for _ in $(seq 50); do [ -e "$work/ready" ] && break; sleep 0.1; done
-trap 'kill $device $pair 2>/dev/null; rm -rf "$work"' EXIT
 echo "serial stand-ins up: the terminal's port is $UTERMIAL_PORT"
 LD_PRELOAD=$work/ptyshim.so "$@"

@@ -14,11 +14,11 @@ namespace UTermial
     class Environment
     {
         private string portName;
-        private int baudRate = 9600;
-        private int dataBits = 8;
-        private Parity parity = Parity.None;
-        private StopBits stopBits = StopBits.One;
-        private Handshake handshake = Handshake.None;
+        private int baudRate;
+        private int dataBits;
+        private Parity parity;
+        private StopBits stopBits;
+        private Handshake handshake;
         private bool newLineCharByEndOfLine;
         private bool displayLocalChar;
         private bool newLineCharIntoEndOfLine;
@@ -73,7 +73,7 @@ namespace UTermial
 
         public void RestoreEnvironment(PortConfigurePanel panel)
         {
-            if (!string.IsNullOrEmpty(portName)) panel.PortName = portName;
+            panel.PortName = portName;
             panel.BaudRate = baudRate;
             panel.DataBits = dataBits;
             panel.Parity = parity;

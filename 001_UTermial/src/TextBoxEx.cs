@@ -7,9 +7,6 @@ namespace UTermial
 {
     class TextBoxEx : TextBox
     {
-        private const int EM_EXSETSEL = 0x0437;
-        private const int EM_SCROLLCARET = 0x00B7;
-
         public TextBoxEx()
             : base()
         {
@@ -128,8 +125,8 @@ namespace UTermial
                     }
                     cr.cpMax = index;
                 }
-                // The selection is set before EM_SCROLLCARET, which scrolls the caret into view,
-                // so the match is visible.
+                // The selection is set before ScrollToCaret, which scrolls the caret into view, so
+                // the match is visible.
                 Select(cr.cpMin, cr.cpMax - cr.cpMin);
                 ScrollToCaret();
             }

@@ -196,8 +196,8 @@ namespace UTermial.DownLoad
 						dlgDownLoad = new UTermial.DownLoadDialog(this.cbFileNames.Text, this.serialPort1, true) ;	//	通过XMODEM下载
 					else
 						dlgDownLoad = new UTermial.DownLoadDialog(this.cbFileNames.Text, this.serialPort1) ;				//	直接下载
-					// This call is modal and returns only when the transfer dialog closes.
 					this.Downloading = true ;
+					// This call is modal and returns only when the transfer dialog closes.
 					dlgDownLoad.ShowDialog(this.ParentForm);	//	传输文件
 					this.Downloading = false ;
 					this.lbSelectedFileName.Text = "" ;
