@@ -139,7 +139,7 @@ namespace UTermial
 				else
 					fileLengthDescription = String.Format("{0} Bytes({1:N} KB)", data_length, data_length / 1024.0f) ;
 
-				this.progressBar1.Maximum = data_length ;
+				this.Invoke(new MethodInvoker(delegate { this.progressBar1.Maximum = data_length ; })) ;
 				byte[] fileBuffer = new byte[4096] ;
 					
 				MemoryStream ms = new MemoryStream();
@@ -164,8 +164,11 @@ namespace UTermial
 						nRead = fs.Read(fileBuffer, 0, 4096) ;
 						while(nRead > 0)
 						{
-							this.progressBar1.Value += nRead ;	//	更新进度条
-							lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum ).ToString("P")) ;
+							this.Invoke(new MethodInvoker(delegate
+							{
+								this.progressBar1.Value += nRead ;	//	更新进度条
+								lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum ).ToString("P")) ;
+							})) ;
 							// 计算校检和
 							byte[] sendData = null ;
 							if(nRead < 4096)
@@ -203,7 +206,7 @@ namespace UTermial
 			}
 			if(this.isRun)
 			{
-				this.Close() ;
+				this.Invoke(new MethodInvoker(this.Close)) ;
 			}
 		}
 		
@@ -281,7 +284,7 @@ namespace UTermial
 
 			try
 			{
-				this.lbInformation.Text = "正在准备进行通讯....!" ;
+				this.Invoke(new MethodInvoker(delegate { this.lbInformation.Text = "正在准备进行通讯....!" ; })) ;
 				if(!this.seriaPort.IsOpen)
 					this.seriaPort.Open() ;
 				using(FileStream fs = new FileStream(this.fileName, FileMode.Open, FileAccess.Read))
@@ -297,7 +300,7 @@ namespace UTermial
 					else
 						fileLengthDescription = String.Format("{0} Bytes({1:N} KB)", data_length, data_length / 1024.0f) ;
 
-					this.progressBar1.Maximum = data_length ;
+					this.Invoke(new MethodInvoker(delegate { this.progressBar1.Maximum = data_length ; })) ;
 					try
 					{
 						fs.Seek(0, SeekOrigin.Begin) ;
@@ -338,8 +341,11 @@ namespace UTermial
 									if(isTransfer)	//	数据已经传输结束
 										break ;										
 									// 数据发送正常,读取下一段字符
-									this.progressBar1.Value += reed_count ;     // 更新进度条
-									lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum).ToString("P")) ;
+									this.Invoke(new MethodInvoker(delegate
+									{
+										this.progressBar1.Value += reed_count ;     // 更新进度条
+										lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum).ToString("P")) ;
+									})) ;
 									arr.Clear() ;
 									reed_count = this.GetDatas(fs, ref buff) ;
 									if(reed_count == 0 || !this.isRun)
@@ -410,7 +416,7 @@ namespace UTermial
 			if(this.isRun)
 			{
 				this.isRun = false ;
-				this.Close() ;
+				this.Invoke(new MethodInvoker(this.Close)) ;
 			}
 		}		
 		#endregion "XMODEM 协议通讯"
