@@ -84,7 +84,7 @@ Public Class ControlTests
 
     <Fact>
     Public Sub TemperatureGridKeepsAMarginAroundItsReadingsAndDrawsThem()
-        Dim grid As New TemperatureGrid() With {.Size = New Size(300, 200)}
+        Dim grid As New TemperatureGrid() With {.Size = New Size(300, 200), .ClosedCurve = True}
         Using Shown(grid)
             grid.BeginInit()
             grid.EndInit()
@@ -93,8 +93,10 @@ Public Class ControlTests
             grid.RealTemperature = 5.0F
             Assert.Equal(0.0F, grid.DisplayMinTemperature)
             Assert.Throws(Of ArgumentException)(Sub() grid.DisplayMinTemperature = 60.0F)
-            grid.ClosedCurve = True
-            Snapshot(grid).Dispose()
+            ' The closed curve is filled from red to DisplayColor on the black plot area.
+            Using plot As Bitmap = Snapshot(grid)
+                Assert.Contains(Enumerable.Range(0, 300).SelectMany(Function(x) Enumerable.Range(0, 200).Select(Function(y) plot.GetPixel(x, y))), Function(c) c.R > 150 AndAlso c.B < 100)
+            End Using
         End Using
     End Sub
 
@@ -123,6 +125,20 @@ Public Class ControlTests
             wizard.SelectedIndex = 3
             bnFinish.PerformClick()
             Assert.True(finished)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemovingTheSelectedWizardPageSelectsTheFirst()
+        Dim wizard As New WizardControl() With {.Dock = DockStyle.Fill}
+        Dim pages = Enumerable.Range(0, 3).Select(Function(i) New WizardPage() With {.Text = "页" & i}).ToArray()
+        wizard.WizardPages.AddRange(pages)
+        Using Shown(wizard)
+            wizard.SelectedIndex = 0
+            wizard.SelectedIndex = 2
+            wizard.WizardPages.Remove(pages(2))
+            Assert.Equal(0, wizard.SelectedIndex)
+            Assert.Equal(New WizardPage() {pages(0)}, wizard.PageContainer.Controls.OfType(Of WizardPage)().Where(Function(p) p.Visible))
         End Using
     End Sub
 

@@ -31,6 +31,7 @@ Public Class HelperTests
     <Fact>
     Public Sub ConvertHelperParsesAndFormats()
         Assert.Equal(New Size(185, 40), ConvertHelper.StringToSize(ConvertHelper.SizeToString(New Size(185, 40))))
+        Assert.Equal(New SizeF(1.5F, 2.5F), ConvertHelper.StringToSizeF("1.5, 2.5"))
         Assert.Equal(New Point(-3, 7), ConvertHelper.StringToPoint(ConvertHelper.PointToString(New Point(-3, 7))))
         Assert.Equal(Shortcut.CtrlS, ConvertHelper.StringToShortcut("ctrls"))
         Assert.Equal(Shortcut.None, ConvertHelper.StringToShortcut(""))
@@ -54,6 +55,14 @@ Public Class HelperTests
     End Sub
 
     <Fact>
+    Public Sub ResourceHelperCutsAnEmbeddedStripIntoImages()
+        ' tests/strip.png: 32 x 16, a white left half and a blue right half.
+        Dim strip As ImageList = ResourceHelper.LoadBitmapStrip(GetType(HelperTests), "Tech.Tests.strip.png", New Size(16, 16))
+        Assert.Equal(2, strip.Images.Count)
+        Assert.Equal(Color.Blue.ToArgb(), CType(strip.Images(1), Bitmap).GetPixel(8, 8).ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub DrawHelperAndTextDrawOnABitmap()
         Using bmp As New Bitmap(60, 30), g As Graphics = Graphics.FromImage(bmp)
             For Each style As VisualStyle In [Enum].GetValues(GetType(VisualStyle))
@@ -66,7 +75,13 @@ Public Class HelperTests
             Assert.Contains(Enumerable.Range(30, 14).SelectMany(Function(x) Enumerable.Range(0, 24).Select(Function(y) bmp.GetPixel(x, y).ToArgb())), Function(argb) argb = SystemColors.MenuText.ToArgb())
             Dim faded As Image = DrawHelper.CreateFadedImage(bmp)
             Assert.Equal(bmp.Size, faded.Size)
-            Tech.Drawing.Text.DrawReverseString(g, "AB", SystemFonts.DefaultFont, New Rectangle(0, 0, 60, 30), Brushes.Black, StringFormat.GenericDefault)
+        End Using
+        ' Turned about the rectangle's centre, text set at its top left lands at its bottom right.
+        Using bmp As New Bitmap(60, 30), g As Graphics = Graphics.FromImage(bmp)
+            Tech.Drawing.Text.DrawReverseString(g, "AB", SystemFonts.DefaultFont, New Rectangle(0, 0, 60, 30), Brushes.Black, New StringFormat())
+            Dim inked = Function(x0 As Integer, y0 As Integer) Enumerable.Range(x0, 30).Any(Function(x) Enumerable.Range(y0, 15).Any(Function(y) bmp.GetPixel(x, y).A > 0))
+            Assert.True(inked(30, 15))
+            Assert.False(inked(0, 0))
         End Using
     End Sub
 

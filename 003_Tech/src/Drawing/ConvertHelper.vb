@@ -44,7 +44,7 @@ Public Class ConvertHelper
     ''' <param name="str">String值</param>
     ''' <returns>SizeF值</returns>
     Public Shared Function StringToSizeF(ByVal str As String) As SizeF
-        Return DirectCast(sc.ConvertFrom(str), Size)
+        Return DirectCast(New SizeFConverter().ConvertFrom(str), SizeF)
     End Function
 
     ''' <summary>

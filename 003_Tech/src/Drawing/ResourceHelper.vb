@@ -296,7 +296,7 @@ Namespace Drawing
 				Return Nothing
 			End If
 
-			Dim resourceStream As Stream = assembly.GetManifestResourceStream(GetType(Bitmap), imageName)
+			Dim resourceStream As Stream = assembly.GetManifestResourceStream(imageName)
 
 			If Nothing Is resourceStream Then
 				Return Nothing

@@ -324,17 +324,13 @@ Namespace Windows.Forms
             ''' <summary> 删除一个向导页 </summary>
             ''' <param name="item">一个需要删除的向导页</param>
             Public Overloads Sub Remove(ByVal item As T)
-                MyBase.Remove(item)
-
-                If item Is Nothing Then Return
-
                 Dim inx As Integer = owner.FindWizardPage(item)
                 Dim sltindex As Integer = owner.SelectedIndex
 
-                If inx = -1 Then Return
-                If inx <> sltindex Then Return
+                ' The selection moves while the page is still in the list, so that it is hidden.
+                If item IsNot Nothing AndAlso inx <> -1 AndAlso inx = sltindex Then owner.SelectedIndex = 0
 
-                owner.SelectedIndex = 0
+                MyBase.Remove(item)
             End Sub
         End Class
 
