@@ -17,8 +17,16 @@ namespace GsmExample
                 return 2;
             }
             GsmModem modem = new GsmModem();
-            Console.WriteLine("Mobile.Gsm.Gsm.Call:      {0}", new Gsm(modem).Call(modem, args[0]));
-            Console.WriteLine("Mobile.Gsm.Call.Gsm.Call: {0}", Mobile.Gsm.Call.Gsm.Call(new GsmModem(), args[0]));
+            try
+            {
+                Console.WriteLine("Mobile.Gsm.Gsm.Call:      {0}", new Gsm(modem).Call(modem, args[0]));
+                Console.WriteLine("Mobile.Gsm.Call.Gsm.Call: {0}", Mobile.Gsm.Call.Gsm.Call(new GsmModem(), args[0]));
+            }
+            catch (ArgumentException e)
+            {
+                Console.Error.WriteLine(e.Message.Replace(Environment.NewLine, " "));
+                return 1;
+            }
             return 0;
         }
     }

@@ -48,7 +48,7 @@ Public Class MainForm
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
-        Dim child As New Form() With {.Text = "控件", .MdiParent = Me, .Size = New Size(480, 420)}
+        Dim child As New Form() With {.Text = "控件", .MdiParent = Me, .Size = New Size(480, 500)}
         Dim childStrip As New ToolStrip()
         childStrip.Items.Add("子窗体工具")
         Dim childTop As New ToolStripPanelEx() With {.Dock = DockStyle.Top}
@@ -61,13 +61,20 @@ Public Class MainForm
         AddHandler led.Click, Sub(s, args) led.Status = CType((led.Status + 1) Mod 3, StatusLed.LedStatus)
         Dim dip As New Tech.Windows.Forms.Switch() With {.Location = New Point(200, 40), .Value = 5}
         Dim line As New TextLine() With {.Text = "TextLine", .Bounds = New Rectangle(10, 110, 440, 20)}
-        Dim grid As New TemperatureGrid() With {.Bounds = New Rectangle(10, 140, 200, 120), .Temperature = 25}
-        Dim wizard As New WizardControl() With {.Bounds = New Rectangle(220, 140, 240, 230)}
+        Dim grid As New TemperatureGrid()
+        grid.BeginInit()
+        grid.Bounds = New Rectangle(10, 140, 200, 120)
+        grid.Temperature = 25
+        Dim wizard As New WizardControl() With {.Bounds = New Rectangle(10, 270, 450, 190)}
         For i As Integer = 1 To 3
             wizard.WizardPages.Add(New WizardPage() With {.Text = "第 " & i & " 页", .DetailText = "WizardPage"})
         Next
         AddHandler wizard.Finished, Sub(s, args) status.Text = "WizardControl: 完成"
         child.Controls.AddRange(New Control() {panel, led, dip, line, grid, wizard, childTop})
+        grid.EndInit()
+        For Each reading As Single In New Single() {26, 29, 27, 31}
+            grid.RealTemperature = reading
+        Next
         child.Show()
         wizard.SelectedIndex = 0
     End Sub
