@@ -84,6 +84,7 @@ namespace Mobile.Gsm
                 i++;
             }
             AtCmdResponse response = AtCmdResponse.EMPTY;
+            Array.Clear(buffer, 0, buffer.Length);
             IAsyncResult ar = stream.BeginWrite(bytes, 0, bytes.Length, new AsyncCallback(WriteCallback), stream);
 
             // Blocks until the write finishes. When BeginWrite completes synchronously, the
@@ -95,8 +96,8 @@ namespace Mobile.Gsm
             if (ar.CompletedSynchronously)
             {
                 MemoryStream memoryStream = new MemoryStream(buffer);
-                // The whole 4096-byte buffer is decoded, zero bytes included. Bytes left over from
-                // an earlier call stay in the buffer and are matched again.
+                // The whole 4096-byte buffer is decoded, zero bytes included; it was cleared before
+                // this call, so only this reply is matched.
                 string str = Encoding.ASCII.GetString(memoryStream.ToArray());
 
                 if (str.Length > 0)
@@ -120,13 +121,14 @@ namespace Mobile.Gsm
                 int i = 0;
                 if (-1 != data)
                 {
-                    // Reads until the stream reports end of stream (-1). Past 4096 bytes the index
-                    // overruns the buffer and throws.
-                    while (-1 != data)
+                    // Reads until the line that holds a known reply, the end of stream (-1) or a
+                    // full buffer.
+                    while (-1 != data && i < buffer.Length)
                     {
 
                         Debug.WriteLine(data.ToString());
                         buffer[i] = Convert.ToByte(data);
+                        if ('\n' == data && AtCmdResponse.EMPTY != GetResponseFromStrings(Encoding.ASCII.GetString(buffer, 0, i + 1))) break;
                         data = stream.ReadByte();
                         i++;
                     }

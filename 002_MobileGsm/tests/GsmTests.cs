@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Text;
 using Mobile.Gsm;
 using Xunit;
 
@@ -18,6 +19,21 @@ namespace MobileGsm.Tests
             Assert.Equal(AtCmdResponse.OK, new Gsm(modem).Call(modem, "10086"));
             Assert.Equal(AtCmdResponse.OK, Mobile.Gsm.Call.Gsm.Call(new GsmModem(), "10086"));
             Assert.Equal(AtCmdResponse.ERROR, Mobile.Gsm.Call.Gsm.Call(new GsmModem(), "10;086"));
+        }
+
+        [Fact]
+        public void EachCallReadsItsOwnReplyUpToItsResultLine()
+        {
+            EndlessModem modem = new EndlessModem();
+            Gsm gsm = new Gsm(modem);
+            modem.Reply = "\r\n+CLIP: \"10086\",129\r\n\r\nRING\r\n";
+            Assert.Equal(AtCmdResponse.RING, gsm.Call(modem, "10086"));
+            modem.Reply = "\r\nBUSY\r\n";
+            Assert.Equal(AtCmdResponse.BUSY, gsm.Call(modem, "10086"));
+            modem.Reply = "\r\n+CLIP: \"10086\",129\r\n\r\nRING\r\n";
+            Assert.Equal(AtCmdResponse.RING, Mobile.Gsm.Call.Gsm.Call(modem, "10086"));
+            modem.Reply = "\r\nBUSY\r\n";
+            Assert.Equal(AtCmdResponse.BUSY, Mobile.Gsm.Call.Gsm.Call(modem, "10086"));
         }
 
         [Fact]
@@ -43,6 +59,26 @@ namespace MobileGsm.Tests
             Assert.Throws<ArgumentNullException>(() => new Gsm(modem).Call(modem, ""));
             Assert.Throws<ArgumentNullException>(() => Mobile.Gsm.Call.Gsm.Call(null, "10086"));
             Assert.Throws<ArgumentNullException>(() => Mobile.Gsm.Call.Gsm.Call(modem, null));
+        }
+
+        /// <summary>
+        /// A modem on a line that never reports end of stream: after its reply it sends NUL bytes.
+        /// </summary>
+        private class EndlessModem : GsmModem
+        {
+            public string Reply;
+            private MemoryStream line;
+
+            public override void Write(byte[] buffer, int offset, int count)
+            {
+                line = new MemoryStream(Encoding.ASCII.GetBytes(Reply));
+            }
+
+            public override int Read(byte[] buffer, int offset, int count)
+            {
+                if (0 == line.Read(buffer, offset, 1)) buffer[offset] = 0;
+                return 1;
+            }
         }
     }
 }

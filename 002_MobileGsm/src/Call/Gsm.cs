@@ -38,6 +38,7 @@ namespace Mobile.Gsm.Call
                 i++;
             }
             AtCmdResponse response = AtCmdResponse.EMPTY;
+            Array.Clear(buffer, 0, buffer.Length);
             IAsyncResult ar = stream.BeginWrite(bytes, 0, bytes.Length, new AsyncCallback(WriteCallback), stream);
 
             ar.AsyncWaitHandle.WaitOne();
@@ -47,8 +48,7 @@ namespace Mobile.Gsm.Call
             if (ar.CompletedSynchronously)
             {
                 MemoryStream memoryStream = new MemoryStream(buffer);
-                // Decodes the full shared buffer, so stale bytes from earlier calls can change the
-                // matched reply.
+                // Decodes the full shared buffer, cleared before this call.
                 string str = Encoding.ASCII.GetString(memoryStream.ToArray());
 
                 if (str.Length > 0)
@@ -77,13 +77,14 @@ namespace Mobile.Gsm.Call
                 int i = 0;
                 if (-1 != data)
                 {
-                    // Reads to end of stream; a reply longer than 4096 bytes overruns the static
+                    // Reads until the line that holds a known reply, the end of stream or a full
                     // buffer.
-                    while (-1 != data)
+                    while (-1 != data && i < buffer.Length)
                     {
 
                         Debug.WriteLine(data.ToString());
                         buffer[i] = Convert.ToByte(data);
+                        if ('\n' == data && AtCmdResponse.EMPTY != Mobile.Gsm.Gsm.GetResponseFromStrings(Encoding.ASCII.GetString(buffer, 0, i + 1))) break;
                         data = stream.ReadByte();
                         i++;
                     }
