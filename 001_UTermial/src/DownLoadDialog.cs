@@ -128,81 +128,89 @@ namespace UTermial
 		private void DownLoadFileByUart()
 		{
 			this.isRun = true ;
-			using(FileStream fs = new FileStream(this.fileName, FileMode.Open, FileAccess.Read))
+			try
 			{
-				// 设置进度信息
-				String fileLengthDescription = "" ;
-				int data_length = (int)fs.Length + 6 ;	//	将文件长度加6 字节的长度也计算在内
-				//显示文件信息
-				if(data_length > 1048576)
-					fileLengthDescription = String.Format("{0} Bytes ({1:N} MB)", data_length, data_length / 1048576.0f) ;
-				else
-					fileLengthDescription = String.Format("{0} Bytes({1:N} KB)", data_length, data_length / 1024.0f) ;
-
-				this.Invoke(new MethodInvoker(delegate { this.progressBar1.Maximum = data_length ; })) ;
-				byte[] fileBuffer = new byte[4096] ;
-					
-				MemoryStream ms = new MemoryStream();
-				UInt16 sum = 0 ;
-
-				try
+				using(FileStream fs = new FileStream(this.fileName, FileMode.Open, FileAccess.Read))
 				{
-					// 发送文件大小
-					byte[] sizeBuff = new byte[4] ;
-					sizeBuff[0] = (byte)(data_length & 0xFF) ;
-					sizeBuff[1] = (byte)((data_length >> 8) & 0xFF) ;
-					sizeBuff[2] = (byte)((data_length >> 16) & 0xFF) ;
-					sizeBuff[3] = (byte)((data_length >> 24) & 0xFF) ;
-					this.seriaPort.Write(sizeBuff, 0, sizeBuff.Length) ;
+					// 设置进度信息
+					String fileLengthDescription = "" ;
+					int data_length = (int)fs.Length + 6 ;	//	将文件长度加6 字节的长度也计算在内
+					//显示文件信息
+					if(data_length > 1048576)
+						fileLengthDescription = String.Format("{0} Bytes ({1:N} MB)", data_length, data_length / 1048576.0f) ;
+					else
+						fileLengthDescription = String.Format("{0} Bytes({1:N} KB)", data_length, data_length / 1024.0f) ;
 
-					// 读文件
-					fs.Seek(0, SeekOrigin.Begin) ;
-					int nRead = 0 ;
+					this.Invoke(new MethodInvoker(delegate { this.progressBar1.Maximum = data_length ; })) ;
+					byte[] fileBuffer = new byte[4096] ;
+						
+					MemoryStream ms = new MemoryStream();
+					UInt16 sum = 0 ;
+
 					try
 					{
-						// 循环发送
-						nRead = fs.Read(fileBuffer, 0, 4096) ;
-						while(nRead > 0)
+						// 发送文件大小
+						byte[] sizeBuff = new byte[4] ;
+						sizeBuff[0] = (byte)(data_length & 0xFF) ;
+						sizeBuff[1] = (byte)((data_length >> 8) & 0xFF) ;
+						sizeBuff[2] = (byte)((data_length >> 16) & 0xFF) ;
+						sizeBuff[3] = (byte)((data_length >> 24) & 0xFF) ;
+						this.seriaPort.Write(sizeBuff, 0, sizeBuff.Length) ;
+
+						// 读文件
+						fs.Seek(0, SeekOrigin.Begin) ;
+						int nRead = 0 ;
+						try
 						{
-							this.Invoke(new MethodInvoker(delegate
-							{
-								this.progressBar1.Value += nRead ;	//	更新进度条
-								lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum ).ToString("P")) ;
-							})) ;
-							// 计算校检和
-							byte[] sendData = null ;
-							if(nRead < 4096)
-							{
-								ms.Write(fileBuffer, 0, nRead) ;
-								sendData = ms.ToArray() ;
-								ms.SetLength(0) ;
-							}
-							else
-								sendData = fileBuffer ;
-							foreach(byte b in sendData)	//	计算校验和, 必须计算整个数组的长度, 与通讯协议对应
-								sum += b ;
-							seriaPort.Write(sendData, 0, sendData.Length);
+							// 循环发送
 							nRead = fs.Read(fileBuffer, 0, 4096) ;
-							if(!this.isRun)
-								break ;
+							while(nRead > 0)
+							{
+								this.Invoke(new MethodInvoker(delegate
+								{
+									this.progressBar1.Value += nRead ;	//	更新进度条
+									lbInformation.Text = String.Format("文件大小:{0}, 已完成:{1}", fileLengthDescription, ( this.progressBar1.Value * 1.0 / this.progressBar1.Maximum ).ToString("P")) ;
+								})) ;
+								// 计算校检和
+								byte[] sendData = null ;
+								if(nRead < 4096)
+								{
+									ms.Write(fileBuffer, 0, nRead) ;
+									sendData = ms.ToArray() ;
+									ms.SetLength(0) ;
+								}
+								else
+									sendData = fileBuffer ;
+								foreach(byte b in sendData)	//	计算校验和, 必须计算整个数组的长度, 与通讯协议对应
+									sum += b ;
+								seriaPort.Write(sendData, 0, sendData.Length);
+								nRead = fs.Read(fileBuffer, 0, 4096) ;
+								if(!this.isRun)
+									break ;
+							}
+							// 发送校检和
+							this.seriaPort.Write(new byte[]{(byte)(sum & 0xFF), (byte)((sum >> 8) & 0xFF)}, 0, 2) ;
 						}
-						// 发送校检和
-						this.seriaPort.Write(new byte[]{(byte)(sum & 0xFF), (byte)((sum >> 8) & 0xFF)}, 0, 2) ;
+						catch(Exception err)
+						{
+							// 读取错误
+							MessageBox.Show(String.Format("传输文件失败...\n{0}", err.Message), "错误", MessageBoxButtons.OK) ;
+						}
 					}
 					catch(Exception err)
 					{
 						// 读取错误
 						MessageBox.Show(String.Format("传输文件失败...\n{0}", err.Message), "错误", MessageBoxButtons.OK) ;
 					}
+					// 关闭流
+					ms.Close() ;
+					ms.Dispose() ;
 				}
-				catch(Exception err)
-				{
-					// 读取错误
-					MessageBox.Show(String.Format("传输文件失败...\n{0}", err.Message), "错误", MessageBoxButtons.OK) ;
-				}
-				// 关闭流
-				ms.Close() ;
-				ms.Dispose() ;
+			}
+			catch(Exception err)
+			{
+				// 打开文件错误
+				MessageBox.Show(String.Format("打开文件失败...\n{0}", err.Message), "错误", MessageBoxButtons.OK) ;
 			}
 			if(this.isRun)
 			{

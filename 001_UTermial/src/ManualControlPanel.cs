@@ -366,8 +366,15 @@ namespace UTermial
                 {
                     if (cbHex.Checked)
                     {
-                        byte[] buffer = StringToHex(tbSendBuffer.Text);
-                        sut.Send(buffer);
+                        try
+                        {
+                            byte[] buffer = StringToHex(tbSendBuffer.Text);
+                            sut.Send(buffer);
+                        }
+                        catch (Exception ex)
+                        {
+                            MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                        }
                     }
                     else
                     {
@@ -436,9 +443,19 @@ namespace UTermial
                 {
                     if (cbHex.Checked)
                     {
-                        byte[] buffer = this.StringToHex(tbSendBuffer.Text);
+                        try
+                        {
+                            byte[] buffer = this.StringToHex(tbSendBuffer.Text);
 
-                        sut.Send(buffer);
+                            sut.Send(buffer);
+                        }
+                        catch (Exception ex)
+                        {
+                            // Auto-send stops on text that can't be sent; ticking it again restarts it.
+                            this.timer1.Stop();
+                            this.cbAutoSend.Checked = false;
+                            MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                        }
                     }
                     else
                     {
@@ -467,9 +484,16 @@ namespace UTermial
                     {
                         if (cbHex.Checked)
                         {
-                            byte[] buffer = this.StringToHex(text);
+                            try
+                            {
+                                byte[] buffer = this.StringToHex(text);
 
-                            sut.Send(buffer);
+                                sut.Send(buffer);
+                            }
+                            catch (Exception ex)
+                            {
+                                MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+                            }
                         }
                         else
                         {

@@ -69,6 +69,10 @@ namespace UTermial
         private CaptionUnitList<CaptionUnit> CaptionUnitLists = null;
         private bool startCaptionData = false;
         private bool pauseCaptionData = false;
+        /// <summary>
+        /// 接收数据的解码器，保留跨两次接收事件的多字节字符
+        /// </summary>
+        private Decoder decoder = null;
         #endregion
 
         #region 构造函数
@@ -188,9 +192,13 @@ namespace UTermial
             onlineTimeValue += 500;
             TimeSpan ts = TimeSpan.FromMilliseconds(onlineTimeValue);
             // ts.Hours leaves out whole days, so after 24 hours the shown time starts again from
-            // 00.
-            tsslMessage.Text = string.Format("已连接 {0:00}:{1:00}:{2:00}    接收:{3} 发送:{4}",
-                ts.Hours, ts.Minutes, ts.Seconds, this.RxCounter, this.TxCounter);
+            // 00. The status bar is set on the UI thread, unless the port was closed meanwhile.
+            this.BeginInvoke(new MethodInvoker(delegate
+            {
+                if (serialPort1.IsOpen)
+                    tsslMessage.Text = string.Format("已连接 {0:00}:{1:00}:{2:00}    接收:{3} 发送:{4}",
+                        ts.Hours, ts.Minutes, ts.Seconds, this.RxCounter, this.TxCounter);
+            }));
         }
         #endregion
 
@@ -261,6 +269,7 @@ namespace UTermial
                 // Encoding.Default is the system ANSI code page. It is used for Write(string) here
                 // and for decoding in serialPort1_DataReceived.
                 serialPort1.Encoding = System.Text.Encoding.Default;
+                decoder = serialPort1.Encoding.GetDecoder();
                 serialPort1.PortName = portConfigurePanel1.PortName;
                 serialPort1.BaudRate = portConfigurePanel1.BaudRate;
                 serialPort1.DataBits = portConfigurePanel1.DataBits;
@@ -515,8 +524,8 @@ namespace UTermial
                     // While the display is paused, typed keys are neither sent nor counted.
                     if (!IsPauseDataDisplay)
                     {
-                        TxCounter++;
                         serialPort1.Write(new string(e.KeyChar, 1));
+                        TxCounter++;
                     }
 
                     if (e.KeyChar == 8)//退格键发送后，不做处理
@@ -538,6 +547,7 @@ namespace UTermial
                 catch (System.Exception ex)
                 {
                     Debug.WriteLine(ex.Message);
+                    MessageBox.Show(ex.Message, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
         }
@@ -572,7 +582,9 @@ namespace UTermial
                     {
                         for (int i = 0; i < bufferLength; i++) buffer[i] &= 0x7F;
                     }
-                    string data = serialPort1.Encoding.GetString(buffer);
+                    char[] chars = new char[decoder.GetCharCount(buffer, 0, bufferLength)];
+                    decoder.GetChars(buffer, 0, bufferLength, chars, 0);
+                    string data = new string(chars);
 
                     // A chunk holding a backspace is dropped whole: it is not shown and not added
                     // to RxCounter.
@@ -612,7 +624,9 @@ namespace UTermial
                             {
                                 byte[] array = Encoding.Unicode.GetBytes(data);
                                 data = Encoding.Unicode.GetString(array);
-                                tbTerminalData.AppendText(data);
+                                // The port raises this event on its own thread; the text box is
+                                // changed on the UI thread.
+                                this.BeginInvoke(new MethodInvoker(delegate { tbTerminalData.AppendText(data); }));
                             }
 
                         }
@@ -730,9 +744,8 @@ namespace UTermial
                         }
                         else
                         {
-                            // Local echo decodes as UTF-8, while string traffic on the port uses
-                            // Encoding.Default.
-                            text = Encoding.UTF8.GetString(buffer);
+                            // Local echo decodes with the port's encoding, as its string traffic.
+                            text = serialPort1.Encoding.GetString(buffer);
                         }
                         this.tbTerminalData.AppendText(text);
                     }

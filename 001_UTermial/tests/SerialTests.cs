@@ -109,7 +109,9 @@ namespace UTermial.Tests
                 WaitFor(() => Shown(form) == "hiAB\r");
 
                 buffer.Text = "41 zz";
-                Assert.Throws<FormatException>(() => Get<Button>(panel, "bnSend").PerformClick());
+                string caption = null;
+                WithModal<Form>(() => Get<Button>(panel, "bnSend").PerformClick(), box => { caption = box.Text; box.Close(); });
+                Assert.Equal("错误", caption);
                 Assert.Equal(5L, Get<long>(form, "TxCounter"));
                 ComboBox history = Get<ComboBox>(panel, "cbHistory");
                 Assert.Equal(new[] { "hi", "41 42 0d", "41 zz" }, history.Items.Cast<object>().Select(i => i.ToString()));
@@ -119,9 +121,22 @@ namespace UTermial.Tests
                 WaitFor(() => Shown(form) == "hiAB\rhi");
                 Assert.False(Get<CheckBox>(panel, "cbHex").Checked);
                 Assert.Equal("41 zz", buffer.Text);
+                caption = null;
+                WithModal<Form>(() => history.SelectedIndex = 2, box => { caption = box.Text; box.Close(); });
+                Assert.Equal("错误", caption);
+                Assert.True(Get<CheckBox>(panel, "cbHex").Checked);
 
+                // Hex auto-send of text that isn't hex reports it once and stops.
                 buffer.Text = "t";
                 Get<NumericUpDown>(panel, "nudAutoSendTime").Value = 100;
+                Get<CheckBox>(panel, "cbAutoSend").Checked = true;
+                caption = null;
+                WithModal<Form>(() => { Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty); WaitFor(() => !Get<CheckBox>(panel, "cbAutoSend").Checked); },
+                    box => { caption = box.Text; box.Close(); });
+                Assert.Equal("错误", caption);
+                Assert.False(Get<Timer>(panel, "timer1").Enabled);
+
+                Get<CheckBox>(panel, "cbHex").Checked = false;
                 Get<CheckBox>(panel, "cbAutoSend").Checked = true;
                 Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty);
                 WaitFor(() => Shown(form).EndsWith("tt"));
@@ -182,6 +197,24 @@ namespace UTermial.Tests
                     Get<Button>(panel, "bnDownload").PerformClick();
                     WaitFor(() => Shown(form).Contains("OK 1280"), () => Shown(form));
                     Assert.Equal(blocks, File.ReadAllBytes(Path.Combine(DeviceStore, "xmodem.bin")));
+
+                    // A file that can't be opened when the transfer starts gives an error box.
+                    Get<CheckBox>(panel, "cbXmodem").Checked = false;
+                    Get<CheckBox>(panel, "cbAccessional").Checked = false;
+                    using (new FileStream(file, FileMode.Open, FileAccess.Read, FileShare.None))
+                    {
+                        WithModal<Form>(() => Get<Button>(panel, "bnDownload").PerformClick(), box => box.Close(), "错误");
+                    }
+                    Assert.False(panel.Downloading);
+                }
+                using (UTermial.DownLoad.DownloadPanel alone = new UTermial.DownLoad.DownloadPanel())
+                {
+                    // A panel given no port refuses, as for a closed one.
+                    ComboBox names = Get<ComboBox>(alone, "cbFileNames");
+                    names.Items.Add(file);
+                    names.SelectedIndex = 0;
+                    Get<CheckBox>(alone, "cbAccessional").Checked = true;
+                    WithModal<Form>(() => Call(alone, "OnDownLoadFile", alone, EventArgs.Empty), box => box.Close(), "错误");
                 }
             }
             finally
@@ -222,8 +255,8 @@ namespace UTermial.Tests
                 });
                 Click(form, "tsmiCaptionStart");
                 Get<SerialPort>(form, "serialPort1").Write("xxOK");
-                WaitFor(() => Get<long>(form, "RxCounter") == 4, () => Shown(form));
-                Assert.Matches(@"^xxOK\t捕捉\[个数\]当前值:\d+\r\n\t捕捉\[长度\]当前值:4\r\n\t捕捉\[记时\]当前值:.+\r\n$", Shown(form));
+                WaitFor(() => System.Text.RegularExpressions.Regex.IsMatch(Shown(form), @"^xxOK\t捕捉\[个数\]当前值:\d+\r\n\t捕捉\[长度\]当前值:4\r\n\t捕捉\[记时\]当前值:.+\r\n$"), () => Shown(form));
+                Assert.Equal(4L, Get<long>(form, "RxCounter"));
             }
         }
 

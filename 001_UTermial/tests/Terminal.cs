@@ -126,16 +126,16 @@ namespace UTermial.Tests
         }
 
         /// <summary>
-        /// Runs show, which opens a modal dialog of type T, and hands the dialog to interact once
-        /// it is up; interact must close it.
+        /// Runs show, which opens a modal dialog of type T (with that caption, when one is given),
+        /// and hands the dialog to interact once it is up; interact must close it.
         /// </summary>
-        public static void WithModal<T>(Action show, Action<T> interact) where T : Form
+        public static void WithModal<T>(Action show, Action<T> interact, string caption = null) where T : Form
         {
             Timer timer = new Timer { Interval = 50 };
             Exception failure = null;
             timer.Tick += delegate
             {
-                T dialog = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && f.Modal);
+                T dialog = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && f.Modal && (caption == null || f.Text == caption));
                 if (dialog == null) return;
                 timer.Stop();
                 try { interact(dialog); }

@@ -172,8 +172,8 @@ namespace UTermial.DownLoad
 		/// <param name="e"></param>
 		private void OnDownLoadFile(object sender, System.EventArgs e)
 		{
-			// Only a port that exists but is closed is rejected here.
-			if(this.serialPort1 != null && !this.serialPort1.IsOpen)
+			// A missing port is rejected the same as a closed one.
+			if(this.serialPort1 == null || !this.serialPort1.IsOpen)
 			{
 				MessageBox.Show("串行通讯端口没有打开，不能进行文件传输操作。", "错误", MessageBoxButtons.OK, MessageBoxIcon.Question) ;
 				return ;
@@ -199,6 +199,7 @@ namespace UTermial.DownLoad
 					this.Downloading = true ;
 					// This call is modal and returns only when the transfer dialog closes.
 					dlgDownLoad.ShowDialog(this.ParentForm);	//	传输文件
+					dlgDownLoad.Dispose() ;
 					this.Downloading = false ;
 					this.lbSelectedFileName.Text = "" ;
 					// ParentForm is null when the panel has no host form, so it must be checked
