@@ -129,6 +129,33 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub WizardKeepsToItsPagesAtTheEdges()
+        Dim wizard As New WizardControl() With {.Dock = DockStyle.Fill, .DefaultImage = Nothing}
+        Dim pages = Enumerable.Range(0, 4).Select(Function(i) New WizardPage() With {.Text = "页" & i}).ToArray()
+        pages(0).Skip = True
+        pages(3).Skip = True
+        wizard.WizardPages.AddRange(pages)
+        ' With no image to show, the wizard opens on the first page that isn't skipped.
+        Using Shown(wizard)
+            Dim buttons = AllControls(wizard).OfType(Of Button)().ToList()
+            Dim bnNext As Button = buttons.First(Function(b) b.Name = "bnNext")
+            Dim bnBack As Button = buttons.First(Function(b) b.Name = "bnBack")
+            Assert.Equal(1, wizard.SelectedIndex)
+            Assert.True(pages(1).Visible)
+            ' Back to the skipped first page turns forward again.
+            bnBack.PerformClick()
+            Assert.Equal(1, wizard.SelectedIndex)
+            Assert.True(pages(1).Visible)
+            ' Past the skipped last page and back.
+            bnNext.PerformClick()
+            bnNext.PerformClick()
+            bnBack.PerformClick()
+            Assert.Equal(2, wizard.SelectedIndex)
+            Assert.True(pages(2).Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RemovingTheSelectedWizardPageSelectsTheFirst()
         Dim wizard As New WizardControl() With {.Dock = DockStyle.Fill}
         Dim pages = Enumerable.Range(0, 3).Select(Function(i) New WizardPage() With {.Text = "页" & i}).ToArray()
@@ -197,6 +224,10 @@ Public Class ControlTests
             GetType(ToolStripSplitButtonColorPicker).GetMethod("OnDropDownItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(picker, New Object() {New ToolStripItemClickedEventArgs(swatch)})
             Assert.Equal(CType(swatch.Tag, Color), picked)
             Assert.Equal(picked, picker.Color)
+            ' The same swatch picked again restores a colour changed in code.
+            picker.Color = Color.Purple
+            GetType(ToolStripSplitButtonColorPicker).GetMethod("OnDropDownItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(picker, New Object() {New ToolStripItemClickedEventArgs(swatch)})
+            Assert.Equal(CType(swatch.Tag, Color), picker.Color)
         End Using
     End Sub
 

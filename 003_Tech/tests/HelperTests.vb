@@ -1,5 +1,6 @@
 Imports System.ComponentModel.Design
 Imports System.IO
+Imports System.Runtime.InteropServices
 Imports System.Xml
 Imports Tech.Drawing
 Imports Tech.Windows.Forms
@@ -31,12 +32,21 @@ Public Class HelperTests
     <Fact>
     Public Sub ConvertHelperParsesAndFormats()
         Assert.Equal(New Size(185, 40), ConvertHelper.StringToSize(ConvertHelper.SizeToString(New Size(185, 40))))
-        Assert.Equal(New SizeF(1.5F, 2.5F), ConvertHelper.StringToSizeF("1.5, 2.5"))
+        Assert.Equal(New SizeF(1.5F, 2.5F), ConvertHelper.StringToSizeF(ConvertHelper.SizeFToString(New SizeF(1.5F, 2.5F))))
         Assert.Equal(New Point(-3, 7), ConvertHelper.StringToPoint(ConvertHelper.PointToString(New Point(-3, 7))))
         Assert.Equal(Shortcut.CtrlS, ConvertHelper.StringToShortcut("ctrls"))
         Assert.Equal(Shortcut.None, ConvertHelper.StringToShortcut(""))
         Assert.Throws(Of ArgumentException)(Function() ConvertHelper.StringToShortcut("NoSuchKey"))
         Assert.Equal("Shift+Ctrl+1", ConvertHelper.ShortcutToString(Shortcut.CtrlShift1))
+    End Sub
+
+    <Fact>
+    Public Sub ListViewFilterStructuresHaveTheNativeLayout()
+        ' POINT is two 32-bit values; LPARAM, UINT_PTR and DWORD_PTR are pointer-sized.
+        Dim p As Integer = IntPtr.Size
+        Assert.Equal(8, Marshal.OffsetOf(GetType(ListViewFilter.HDHITTESTINFO), "flags").ToInt32())
+        Assert.Equal(16 + 3 * p, Marshal.OffsetOf(GetType(ListViewFilter.HDITEM), "iImage").ToInt32())
+        Assert.Equal(If(p = 8, 64, 40), Marshal.OffsetOf(GetType(ListViewFilter.NMCUSTOMDRAW), "uItemState").ToInt32())
     End Sub
 
     <Fact>

@@ -24,7 +24,7 @@ Public Class ConvertHelper
     ''' <param name="size">SizeF值</param>
     ''' <returns>String值</returns>
     Public Shared Function SizeFToString(ByVal size As SizeF) As String
-        Return DirectCast(sc.ConvertTo(size, stringType), String)
+        Return DirectCast(New SizeFConverter().ConvertTo(size, stringType), String)
     End Function
 
     ''' <summary>

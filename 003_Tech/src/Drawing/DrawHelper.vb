@@ -169,11 +169,12 @@ Namespace Drawing
         End Function
 
         Public Shared Function CreateFadedImage(ByVal image As Image, ByVal dx As Integer, ByVal dy As Integer) As Image
-            Dim cache As New Bitmap(image)
-            ' dx and dy must lie inside the image, or GetPixel throws. The colour found there
-            ' becomes the key that every matching pixel keeps unchanged.
-            Dim transparent As Color = cache.GetPixel(dx, dy)
-            Return CreateFadedImage(cache, transparent)
+            Using cache As New Bitmap(image)
+                ' dx and dy must lie inside the image, or GetPixel throws. The colour found there
+                ' becomes the key that every matching pixel keeps unchanged.
+                Dim transparent As Color = cache.GetPixel(dx, dy)
+                Return CreateFadedImage(cache, transparent)
+            End Using
         End Function
 
         Public Shared Function CreateFadedImage(ByVal image As Image, ByVal transparent As Color) As Image
@@ -583,12 +584,15 @@ Namespace Drawing
                         Else
                             ' In the XP style the resting state is drawn faded, while hot and
                             ' pressed states use the image as given.
-                            g.DrawImageUnscaled(DrawHelper.CreateFadedImage(image), drawRect)
+                            Using faded As Image = DrawHelper.CreateFadedImage(image)
+                                g.DrawImageUnscaled(faded, drawRect)
+                            End Using
                         End If
                     Case VisualStyle.IDE
                         If state = DrawItemState.HotLight Then
-                            Dim shadow As Image = DrawHelper.CreateShadowImage(image)
-                            g.DrawImageUnscaled(shadow, drawRect)
+                            Using shadow As Image = DrawHelper.CreateShadowImage(image)
+                                g.DrawImageUnscaled(shadow, drawRect)
+                            End Using
                             ' The shadow stays at drawRect and the image moves 1 pixel up and
                             ' left, so the shadow shows at its lower right.
                             g.DrawImageUnscaled(image, drawRect.X - 1, drawRect.Y - 1)
@@ -596,7 +600,9 @@ Namespace Drawing
                             If state = DrawItemState.Selected Then
                                 g.DrawImageUnscaled(image, drawRect)
                             Else
-                                g.DrawImageUnscaled(DrawHelper.CreateFadedImage(image), drawRect)
+                                Using faded As Image = DrawHelper.CreateFadedImage(image)
+                                    g.DrawImageUnscaled(faded, drawRect)
+                                End Using
                             End If
                         End If
                     Case VisualStyle.Plain
@@ -626,8 +632,10 @@ Namespace Drawing
             If state <> DrawItemState.Disabled Then
                 g.DrawString(text, font, brush, drawRect, format)
             Else
+                ' The white highlight sits 1 pixel right and down; the grey text on the rectangle.
                 drawRect.Offset(1, 1)
                 g.DrawString(text, font, Brushes.White, drawRect, format)
+                drawRect.Offset(-1, -1)
 
                 Using disabledBrush As New SolidBrush(SystemColors.GrayText)
                     g.DrawString(text, font, disabledBrush, drawRect, format)
@@ -1488,7 +1496,9 @@ Namespace Drawing
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal color As Color, ByVal bdf As BoardDistorFlags, ByVal drawRect As RectangleF)
             Using brush As Brush = New SolidBrush(color)
-                g.FillPath(brush, CreateBoardDistorPath(bdf, drawRect))
+                Using path As GraphicsPath = CreateBoardDistorPath(bdf, drawRect)
+                    g.FillPath(brush, path)
+                End Using
             End Using
         End Sub
 
@@ -1499,11 +1509,15 @@ Namespace Drawing
         End Sub
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal brush As Brush, ByVal bdf As BoardDistorFlags, ByVal drawRect As RectangleF)
-            g.FillPath(brush, CreateBoardDistorPath(bdf, drawRect))
+            Using path As GraphicsPath = CreateBoardDistorPath(bdf, drawRect)
+                g.FillPath(brush, path)
+            End Using
         End Sub
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal brush As Brush, ByVal bdf As BoardDistorFlags, ByVal drawRect As Rectangle)
-            g.FillPath(brush, CreateBoardDistorPath(bdf, drawRect))
+            Using path As GraphicsPath = CreateBoardDistorPath(bdf, drawRect)
+                g.FillPath(brush, path)
+            End Using
         End Sub
 #End Region
 
@@ -1511,7 +1525,9 @@ Namespace Drawing
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal color As Color, ByVal dir As Direction, ByVal drawRect As RectangleF)
             Using brush As Brush = New SolidBrush(color)
-                g.FillPath(brush, CreateBoardDistorPath(dir, drawRect))
+                Using path As GraphicsPath = CreateBoardDistorPath(dir, drawRect)
+                    g.FillPath(brush, path)
+                End Using
             End Using
         End Sub
 
@@ -1522,11 +1538,15 @@ Namespace Drawing
         End Sub
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal brush As Brush, ByVal dir As Direction, ByVal drawRect As RectangleF)
-            g.FillPath(brush, CreateBoardDistorPath(dir, drawRect))
+            Using path As GraphicsPath = CreateBoardDistorPath(dir, drawRect)
+                g.FillPath(brush, path)
+            End Using
         End Sub
 
         Public Shared Sub DrawDistorBoard(ByVal g As Graphics, ByVal brush As Brush, ByVal dir As Direction, ByVal drawRect As Rectangle)
-            g.FillPath(brush, CreateBoardDistorPath(dir, drawRect))
+            Using path As GraphicsPath = CreateBoardDistorPath(dir, drawRect)
+                g.FillPath(brush, path)
+            End Using
         End Sub
 #End Region
 
@@ -1578,11 +1598,11 @@ Namespace Drawing
                 Tech.Win32.User32.UpdateLayeredWindow(handle, screenDC, topPos, size, memoryDC, pointSource, 0, blend, 2) ' ULW_ALPHA
             Finally
                 Tech.Win32.User32.ReleaseDC(IntPtr.Zero, screenDC)
-                Tech.Win32.Gdi32.DeleteDC(memoryDC)
                 If bitmapHandle <> IntPtr.Zero Then
                     Tech.Win32.Gdi32.SelectObject(memoryDC, origBmp)
                     Tech.Win32.Gdi32.DeleteObject(bitmapHandle)
                 End If
+                Tech.Win32.Gdi32.DeleteDC(memoryDC)
             End Try
         End Sub
 

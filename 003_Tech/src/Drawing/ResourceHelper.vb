@@ -661,14 +661,15 @@ Namespace Drawing
 		Public Shared Function GetimageListFromXmlFile(ByVal xmlFileName As String, ByVal xmlElement As String) As ImageList
 			' xmlElement names a text-only element whose text is the fragment, as for
 			' GetBitmapFromXml.
-			Dim xmlReader As XmlTextReader = New XmlTextReader(xmlFileName)
-			xmlReader.DtdProcessing = DtdProcessing.Ignore
+			Using xmlReader As XmlTextReader = New XmlTextReader(xmlFileName)
+				xmlReader.DtdProcessing = DtdProcessing.Ignore
 
-			Dim imageList As ImageList = GetImageListFromXml(xmlReader, xmlElement)
+				Dim imageList As ImageList = GetImageListFromXml(xmlReader, xmlElement)
 
-			xmlReader.Close()
+				xmlReader.Close()
 
-			Return imageList
+				Return imageList
+			End Using
 		End Function
 
 		Public Shared Function GetImageListFromXml(ByVal xmlReader As XmlTextReader, ByVal xmlElement As String) As ImageList

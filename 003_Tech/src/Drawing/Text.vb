@@ -91,22 +91,25 @@ Namespace Drawing
             ' ToHfont makes a new GDI font handle owned by this method. The previous font is
             ' selected back in before DeleteObject, because a font still selected into a DC must
             ' not be deleted.
-            hFont = font.ToHfont()
-            hOldFont = Win32.Gdi32.SelectObject(hdc, hFont)
-            rc = New Win32.RECT()
-            rc.left = 0
-            rc.right = 0
-            rc.top = 0
-            rc.bottom = 0
-            ' A Nothing text or font throws before the DC is released.
-            Win32.User32.DrawText(hdc, text, text.Length, rc, 1056)
-            Win32.Gdi32.SelectObject(hdc, hOldFont)
-            Win32.Gdi32.DeleteObject(hFont)
-            If Not graphics Is Nothing Then
-                graphics.ReleaseHdc(hdc)
-            Else
-                Win32.User32.ReleaseDC(IntPtr.Zero, hdc)
-            End If
+            Try
+                hFont = font.ToHfont()
+                hOldFont = Win32.Gdi32.SelectObject(hdc, hFont)
+                rc = New Win32.RECT()
+                rc.left = 0
+                rc.right = 0
+                rc.top = 0
+                rc.bottom = 0
+                ' A Nothing text or font throws, after the font and the DC are released.
+                Win32.User32.DrawText(hdc, text, text.Length, rc, 1056)
+            Finally
+                Win32.Gdi32.SelectObject(hdc, hOldFont)
+                Win32.Gdi32.DeleteObject(hFont)
+                If Not graphics Is Nothing Then
+                    graphics.ReleaseHdc(hdc)
+                Else
+                    Win32.User32.ReleaseDC(IntPtr.Zero, hdc)
+                End If
+            End Try
 
             Return New Size(rc.right - rc.left, rc.bottom - rc.top)
         End Function
@@ -126,21 +129,24 @@ Namespace Drawing
             Else
                 hdc = Win32.User32.GetDC(IntPtr.Zero)
             End If
-            hFont = font.ToHfont()
-            hOldFont = Win32.Gdi32.SelectObject(hdc, hFont)
-            prc = New Win32.RECT()
-            prc.left = rc.Left
-            prc.right = rc.Right
-            prc.top = rc.Top
-            prc.bottom = rc.Bottom
-            Win32.User32.DrawText(hdc, text, text.Length, prc, drawFlags)
-            Win32.Gdi32.SelectObject(hdc, hOldFont)
-            Win32.Gdi32.DeleteObject(hFont)
-            If Not graphics Is Nothing Then
-                graphics.ReleaseHdc(hdc)
-            Else
-                Win32.User32.ReleaseDC(IntPtr.Zero, hdc)
-            End If
+            Try
+                hFont = font.ToHfont()
+                hOldFont = Win32.Gdi32.SelectObject(hdc, hFont)
+                prc = New Win32.RECT()
+                prc.left = rc.Left
+                prc.right = rc.Right
+                prc.top = rc.Top
+                prc.bottom = rc.Bottom
+                Win32.User32.DrawText(hdc, text, text.Length, prc, drawFlags)
+            Finally
+                Win32.Gdi32.SelectObject(hdc, hOldFont)
+                Win32.Gdi32.DeleteObject(hFont)
+                If Not graphics Is Nothing Then
+                    graphics.ReleaseHdc(hdc)
+                Else
+                    Win32.User32.ReleaseDC(IntPtr.Zero, hdc)
+                End If
+            End Try
 
             Return New Size(prc.right - prc.left, prc.bottom - prc.top)
         End Function

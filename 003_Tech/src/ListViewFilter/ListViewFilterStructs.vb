@@ -8,8 +8,8 @@ Namespace Global.ListViewFilter
 	''' and their String fields marshal as Ansi, so the field order must stay as written.
 	''' </summary>
 	Public Structure HDHITTESTINFO
-		Public x As Long
-		Public y As Long
+		Public x As Integer
+		Public y As Integer
 		Public flags As UInteger
 		Public iItem As Integer
 	End Structure
@@ -21,7 +21,7 @@ Namespace Global.ListViewFilter
 		Public hbm As IntPtr
 		Public cchTextMax As Integer
 		Public fmt As Tech.Win32.W32_HDF
-		Public lParam As Integer
+		Public lParam As IntPtr
 		Public iImage As Integer
 		Public iOrder As Integer
 		''' <summary>
@@ -54,7 +54,7 @@ Namespace Global.ListViewFilter
 		Public pszText As String
 		Public cchTextMax As Integer
 		Public iImage As Integer
-		Public lParam As Integer
+		Public lParam As IntPtr
 		Public iIndent As Integer
 	End Structure
 
@@ -71,14 +71,14 @@ Namespace Global.ListViewFilter
 		Public dwDrawStage As Integer
 		Public hdc As IntPtr
 		Public rc As RECT
-		Public dwItemSpec As Integer
+		Public dwItemSpec As IntPtr
 		Public uItemState As Integer
 		Public lItemlParam As IntPtr
 	End Structure
 
 	Public Structure NMHDR
 		Public hwndFrom As IntPtr
-		Public idFrom As Integer
+		Public idFrom As IntPtr
 		Public code As Integer
 	End Structure
 

@@ -7,7 +7,8 @@ Friend NotInheritable Class Sound
     Public Shared Sub MessageBeep(ByVal type As BeepTypes)
         ' MessageBeep returns False on failure; SetLastError lets GetLastWin32Error read that
         ' call's own error code.
-        If MessageBeep(CUInt(type)) = False Then
+        ' Simple (-1) is passed as &HFFFFFFFF.
+        If MessageBeep(CUInt(CLng(type) And &HFFFFFFFFL)) = False Then
             Dim error_ As Integer = Runtime.InteropServices.Marshal.GetLastWin32Error()
             Throw New ComponentModel.Win32Exception(error_)
         End If

@@ -253,7 +253,9 @@ Namespace Windows.Forms
             ' The text is centred on the whole client area, not on DisplayRectangle, using integer
             ' division. Example: client width 185 and text width 45 give x = 70.
             Dim size As SizeF = e.Graphics.MeasureString(Me.Text, Me.Font)
-            e.Graphics.DrawString(Me.Text, Me.Font, New SolidBrush(Color.Black), (Me.ClientRectangle.Width - CInt(Fix(size.Width))) \ 2, (Me.ClientRectangle.Height - CInt(Fix(size.Height))) \ 2)
+            Using textBrush As New SolidBrush(Me.ForeColor)
+                e.Graphics.DrawString(Me.Text, Me.Font, textBrush, (Me.ClientRectangle.Width - CInt(Fix(size.Width))) \ 2, (Me.ClientRectangle.Height - CInt(Fix(size.Height))) \ 2)
+            End Using
             ' Draw bevels
             Me.DrawBevel(e.Graphics, Me.m_OuterRect, Me._bevelOuter)
             ' The outer bevel is drawn before the inner one, and both after the text, so the
@@ -312,10 +314,10 @@ Namespace Windows.Forms
         ''' <param name="bevel">BevelStyles</param>
         Protected Overridable Sub DrawBevel(ByVal e As Graphics, ByVal drawRect As Rectangle, ByVal bevel As BevelStyles)
             ' Get sys. colors
-            Using sysHighLight As Pen = New Pen(New SolidBrush(Color.White))
+            Using sysHighLight As Pen = New Pen(Color.White)
                 ' Fixed white and gray are used, not system colours, so the bevel does not follow
                 ' the Windows colour scheme.
-                Using sysShadow As Pen = New Pen(New SolidBrush(Color.Gray))
+                Using sysShadow As Pen = New Pen(Color.Gray)
                     Select Case bevel
                         ' Pass i draws one ring inset by i pixels. A raised bevel has a light top
                         ' and left with a dark bottom and right, and bsLowered swaps the pens.

@@ -49,7 +49,8 @@ Namespace Windows.Forms
         ''' 处理控件下拉菜单中的鼠标事件，将选择的 Color 传递到相关处理事件
         ''' </summary>
         Protected Overrides Sub OnDropDownItemClicked(ByVal e As ToolStripItemClickedEventArgs)
-            If Not DesignMode AndAlso DefaultItem IsNot e.ClickedItem Then
+            ' The default swatch clicked again is picked again too.
+            If Not DesignMode Then
                 If TypeOf DefaultItem Is ToolStripButton Then
                     CType(DefaultItem, ToolStripButton).Checked = False
                 End If

@@ -56,18 +56,18 @@ Namespace Windows.Forms
 
             Else
                 If box Is textBox1 Then
-                    ' Each mask keeps the other three low bits: 7, 11, 13 and 14 clear bit 3, 2, 1
-                    ' and 0. For example, 15 And 11 = 11.
-                    switchValue = switchValue And 7
+                    ' Each mask keeps every other bit: 247, 251, 253 and 254 clear bit 3, 2, 1
+                    ' and 0. For example, 15 And 251 = 11.
+                    switchValue = switchValue And 247
                 End If
                 If box Is textBox2 Then
-                    switchValue = switchValue And 11
+                    switchValue = switchValue And 251
                 End If
                 If box Is textBox3 Then
-                    switchValue = switchValue And 13
+                    switchValue = switchValue And 253
                 End If
                 If box Is textBox4 Then
-                    switchValue = switchValue And 14
+                    switchValue = switchValue And 254
 
                 End If
             End If

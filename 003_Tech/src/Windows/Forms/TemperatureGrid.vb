@@ -560,7 +560,7 @@ Namespace Windows.Forms
             ControlPaint.DrawBorder(e.Graphics, DisplayRectangle, Color.Black, ButtonBorderStyle.Solid)
             e.Graphics.DrawString(Me.Text, Me.Font, SystemBrushes.WindowText, TextRect, text_sf)
             e.Graphics.DrawString(String.Format("设置 {0:F1}℃", _temperature), Me.Font, SystemBrushes.WindowText, TextRect.Left, TextRect.Top + (TextRect.Height - Font.Height) / 2.0F)
-            e.Graphics.DrawString(String.Format("实际 {0:F1}℃", _realTemperature), Me.Font, SystemBrushes.WindowText, TextRect.Left, TextRect.Top + TextRect.Bottom - Font.Height)
+            e.Graphics.DrawString(String.Format("实际 {0:F1}℃", _realTemperature), Me.Font, SystemBrushes.WindowText, TextRect.Left, TextRect.Bottom - Font.Height)
 
             Using b As Brush = New SolidBrush(_gridBackColor)
                 e.Graphics.FillRectangle(b, GridRect)

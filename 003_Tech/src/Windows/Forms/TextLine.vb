@@ -132,8 +132,8 @@ Public Class TextLine
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
-        Using sysHighLight As New Pen(New SolidBrush(Color.White))
-            Using sysShadow As New Pen(New SolidBrush(Color.Gray))
+        Using sysHighLight As New Pen(Color.White)
+            Using sysShadow As New Pen(Color.Gray)
                 ' For bsLowered, the upper or left line uses gray and the one beside it white,
                 ' which gives an etched groove. Every other style, including bsNone, swaps the
                 ' pens and draws a ridge.
@@ -152,6 +152,7 @@ Public Class TextLine
         ' Font.Height 17 gives 8, so the two lines fall at y 8 and 9.
         Dim halfHeight As Single = Me.Font.Height \ 2
         Dim sf As New StringFormat()
+        Dim textBrush As New SolidBrush(Me.ForeColor)
         ' NoWrap and NoClip keep the caption on one line and let it draw even when the client
         ' rectangle is smaller than the text.
         sf.FormatFlags = sf.FormatFlags Or StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
@@ -162,7 +163,7 @@ Public Class TextLine
                 Select Case Me._textAlign
                     Case TextAligns.LeftTop
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), Me.ClientRectangle, sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
                         End If
                         ' The line starts where the measured text ends. With empty text the
                         ' measured width is 0, so the line spans the full width.
@@ -171,7 +172,7 @@ Public Class TextLine
 
                     Case TextAligns.RightButtom
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top), sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top), sf)
                         End If
                         e.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight))
                         e.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight + 1))
@@ -181,7 +182,7 @@ Public Class TextLine
                             ' (Right - width) / 2 is the text's left edge, because
                             ' ClientRectangle.Left is always 0. Example: Right 200 and text width
                             ' 60 put the text at 70, with lines from 0 to 70 and from 130 to 200.
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top), sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top), sf)
                         End If
                         e.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight))
                         e.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight + 1))
@@ -195,7 +196,7 @@ Public Class TextLine
                 Select Case Me._textAlign
                     Case TextAligns.LeftTop
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), Me.ClientRectangle, sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
                         End If
                         ' In vertical mode the lines run at x = halfHeight and halfHeight + 1,
                         ' starting below the text.
@@ -204,14 +205,14 @@ Public Class TextLine
 
                     Case TextAligns.RightButtom
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New PointF(ClientRectangle.Left, ClientRectangle.Bottom - size.Width), sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, ClientRectangle.Bottom - size.Width), sf)
                         End If
                         e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom - size.Width))
                         e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom - size.Width))
 
                     Case TextAligns.Center
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, New SolidBrush(Me.ForeColor), New PointF(ClientRectangle.Left, (ClientRectangle.Bottom - size.Width) / 2), sf)
+                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, (ClientRectangle.Bottom - size.Width) / 2), sf)
                         End If
                         e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, (ClientRectangle.Bottom - size.Width) / 2))
                         e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom - size.Width) / 2))
@@ -219,6 +220,8 @@ Public Class TextLine
                         e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom + size.Width) / 2), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom))
                 End Select
         End Select
+        textBrush.Dispose()
+        sf.Dispose()
 
     End Sub
 

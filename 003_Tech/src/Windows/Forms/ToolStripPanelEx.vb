@@ -52,12 +52,15 @@ Public Class ToolStripPanelEx : Inherits ToolStripPanel
             End If
         End Sub
         ''' <summary>
-        ''' Takes this form's adopted strips back out of the owning panel when the form closes.
+        ''' Takes this form's adopted strips back out of the owning panel when the form closes,
+        ''' disposes them and drops this entry.
         ''' </summary>
         Private Sub parentForm_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
             For Each ctrl As Control In _controls
                 parent.Controls.Remove(ctrl)
+                ctrl.Dispose()
             Next
+            parent.tspcHost.Items.Remove(Me)
         End Sub
 
         Private _controls As ArrayList = New ArrayList()

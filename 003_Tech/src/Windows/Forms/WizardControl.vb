@@ -133,7 +133,7 @@ Namespace Windows.Forms
                 If Me.IsHandleCreated Then
                     Dim selectedPageTemp As WizardPage = Nothing
 
-                    If _selectedIndex <> -1 Then
+                    If _selectedIndex <> -1 AndAlso _selectedIndex < _wizardPages.Count Then
                         selectedPageTemp = _wizardPages.Item(_selectedIndex)
 
                         If Not Me.DesignMode Then
@@ -147,7 +147,8 @@ Namespace Windows.Forms
 
                     ' The direction is taken before _selectedIndex is overwritten, so skipped
                     ' pages are passed in the same direction. Example: with pages 0 to 3 and page
-                    ' 2 skipped, Next from 1 sets 2, which then sets 3.
+                    ' 2 skipped, Next from 1 sets 2, which then sets 3. A skipped first page turns
+                    ' Back forward again.
                     Dim isForw As Boolean = (value > _selectedIndex)
 
                     _selectedIndex = value
@@ -158,7 +159,7 @@ Namespace Windows.Forms
                             If selectedPageTemp.Skip = True Then
                                 selectedPageTemp.Visible = False
                                 selectedPageTemp.Parent = Nothing
-                                If Not isForw Then
+                                If Not isForw AndAlso Me.SelectedIndex > 0 Then
                                     Me.SelectedIndex = Me.SelectedIndex - 1
                                 Else
                                     Me.SelectedIndex = Me.SelectedIndex + 1
@@ -421,13 +422,13 @@ Namespace Windows.Forms
 
             ' An image taller than the header is stretched into an 80-pixel column of full header
             ' height. Otherwise it keeps its natural size and is centred vertically. Example: with
-            ' a header of 75 and an image of 49, Top is 13.
-            If pbImage.Image.Height > plWizardPage.Height Then
+            ' a header of 75 and an image of 49, Top is 13. Without an image neither applies.
+            If pbImage.Image IsNot Nothing AndAlso pbImage.Image.Height > plWizardPage.Height Then
                 pbImage.SizeMode = PictureBoxSizeMode.StretchImage
                 pbImage.Height = plWizardPage.Height
                 pbImage.Width = 80
                 pbImage.Top = 0
-            Else
+            ElseIf pbImage.Image IsNot Nothing Then
                 pbImage.SizeMode = PictureBoxSizeMode.AutoSize
                 pbImage.Top = ((plWizardPage.Height - pbImage.Image.Height) \ 2)
             End If

@@ -182,9 +182,10 @@ Namespace Windows.Forms
                 Return _titleRegionBackColor
             End Get
             Set(ByVal Value As Color)
-                ' Unlike the other appearance setters, this one has no unchanged check and
-                ' requests no refresh from wizardControl.
+                If _titleRegionBackColor = Value Then Return
                 _titleRegionBackColor = Value
+                If wizardControl Is Nothing Then Return
+                wizardControl.UpdateWizardPageProperty(Me)
             End Set
         End Property
 

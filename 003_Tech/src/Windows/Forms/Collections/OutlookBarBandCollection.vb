@@ -44,6 +44,7 @@ Namespace Windows.Forms.Collections
         Public Overloads Sub Remove(ByVal band As OutlookBarBand)
             ' The index is read before removal, while the band is still in the list.
             Dim i As Integer = Me.IndexOf(band)
+            If i = -1 Then Exit Sub
             InnerList.Remove(band)
             Me.OnRemoveComplete(i, band)
         End Sub

@@ -1,7 +1,7 @@
 Namespace Windows.Forms.Collections
     ''' <summary>
-    ''' Holds the items of one band. Every change made through Add, Insert, Remove and RemoveAt
-    ''' raises Changed.
+    ''' Holds the items of one band. Every change made through Add, Insert, Remove, RemoveAt and
+    ''' the indexer raises Changed.
     ''' </summary>
     Public Class OutlookBarItemCollection
         Inherits System.Collections.CollectionBase
@@ -57,7 +57,9 @@ Namespace Windows.Forms.Collections
             End Get
             Set(ByVal Value As OutlookBarItem)
                 If index < 0 OrElse index >= Count OrElse Me.InnerList(index) Is Value Then Exit Property
+                Value._band = _band
                 Me.InnerList(index) = Value
+                RaiseChanged()
             End Set
         End Property
         Private Sub RaiseChanged()

@@ -512,9 +512,10 @@ Friend Class WizardControlDesigner
         Select Case m.Msg
             Case 123 ' WM_CONTEXTMENU
                 ' The X and Y screen coordinates are the signed low and high words of LParam. The
-                ' arithmetic shift keeps the sign of Y.
-                Dim x As Integer = SignedLOWORD(CInt(m.LParam))
-                Dim y As Integer = CInt(m.LParam) >> 16
+                ' arithmetic shift keeps the sign of Y. Only the low 32 bits of LParam are read.
+                Dim lParam As Integer = CInt((m.LParam.ToInt64() << 32) >> 32)
+                Dim x As Integer = SignedLOWORD(lParam)
+                Dim y As Integer = lParam >> 16
 
                 ' Both values are -1 when the menu is opened from the keyboard, so the cursor
                 ' position is used instead.

@@ -92,11 +92,12 @@ Namespace Windows.Forms.StatusLed
                 End Using
             End If
 
-            Dim centerFormat As StringFormat = StringFormat.GenericDefault
-            centerFormat.Alignment = StringAlignment.Center
-            centerFormat.LineAlignment = StringAlignment.Center
-            Using textBrush As Brush = New SolidBrush(Me.ForeColor)
-                e.Graphics.DrawString(Me.Text, Me.Font, textBrush, ClientRectangle, centerFormat)
+            Using centerFormat As StringFormat = New StringFormat(StringFormat.GenericDefault)
+                centerFormat.Alignment = StringAlignment.Center
+                centerFormat.LineAlignment = StringAlignment.Center
+                Using textBrush As Brush = New SolidBrush(Me.ForeColor)
+                    e.Graphics.DrawString(Me.Text, Me.Font, textBrush, ClientRectangle, centerFormat)
+                End Using
             End Using
 
             ' Called last so that Paint event handlers draw over the lamp.
