@@ -286,7 +286,8 @@ namespace UTermial
 
         /// <summary>
         /// This hides Control.Enabled and only toggles the editing controls. The getter returns
-        /// true only when every one of them is enabled and the text box is writable.
+        /// true only when every one of them is enabled and the text box is writable. Auto-send
+        /// pauses while disabled and resumes when enabled again if it is still ticked.
         /// </summary>
         public bool Enabled
         {
@@ -299,6 +300,7 @@ namespace UTermial
             {
                 bnClearSendBuffer.Enabled = cbDirectSend.Enabled = cbAutoSend.Enabled = bnSend.Enabled = value;
                 tbSendBuffer.ReadOnly = !value;
+                timer1.Enabled = value && cbAutoSend.Checked;
             }
         }
 

@@ -140,6 +140,12 @@ namespace UTermial.Tests
                 Get<CheckBox>(panel, "cbAutoSend").Checked = true;
                 Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty);
                 WaitFor(() => Shown(form).EndsWith("tt"));
+                // Auto-send pauses while disconnected and goes on once connected again.
+                PortConfigurePanel port = Get<PortConfigurePanel>(form, "portConfigurePanel1");
+                port.ControlButton.PerformClick();
+                Assert.False(Get<Timer>(panel, "timer1").Enabled);
+                port.ControlButton.PerformClick();
+                Assert.True(Get<Timer>(panel, "timer1").Enabled);
                 Get<CheckBox>(panel, "cbAutoSend").Checked = false;
                 Call(panel, "cbAutoSend_Click", panel, EventArgs.Empty);
 
