@@ -128,8 +128,8 @@ Namespace Windows.Forms
                 If value < 0 Then Return
 
                 If _selectedIndex = value Then Return
-                ' Before the handle exists, only the index, the button states and the event are
-                ' updated. No page is shown or hidden.
+                ' Before the handle exists, only the button states and the event are updated. The
+                ' index is not stored and no page is shown or hidden; OnLoad then selects page 0.
                 If Me.IsHandleCreated Then
                     Dim selectedPageTemp As WizardPage = Nothing
 
