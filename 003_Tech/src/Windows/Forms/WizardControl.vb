@@ -131,10 +131,10 @@ Namespace Windows.Forms
                 ' Before the handle exists, only the button states and the event are updated. The
                 ' index is not stored and no page is shown or hidden; OnLoad then selects page 0.
                 If Me.IsHandleCreated Then
-                    Dim selectedPageTemp As WizardPage = Nothing
+                    ' SelectedPage is Nothing when the old index is -1 or past the last page.
+                    Dim selectedPageTemp As WizardPage = Me.SelectedPage
 
-                    If _selectedIndex <> -1 AndAlso _selectedIndex < _wizardPages.Count Then
-                        selectedPageTemp = _wizardPages.Item(_selectedIndex)
+                    If selectedPageTemp IsNot Nothing Then
 
                         If Not Me.DesignMode Then
                             ' At run time an unselected page is detached from plPages. In the
