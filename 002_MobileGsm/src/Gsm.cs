@@ -1,5 +1,4 @@
 using System;
-using System.Linq;
 using System.Text;
 using System.IO;
 using System.Diagnostics;
@@ -50,9 +49,9 @@ namespace Mobile.Gsm
 
         #region 内部方法
 
-        internal static AtCmdResponse GetResponseFromStrings(string s)
+        internal static AtCmdResponse GetResponseFromStrings(string reply)
         {
-            string str = s.ToUpper();
+            string str = reply.ToUpper();
             // Checks run in this order and stop at the first match, so a reply holding both "OK"
             // and "ERROR" maps to OK. An empty or unmatched reply gives EMPTY.
             if (str.Contains("OK")) return AtCmdResponse.OK;
@@ -69,14 +68,12 @@ namespace Mobile.Gsm
         {
             if (null == stream) throw new ArgumentNullException("stream", "System.IO.Stream 对象不能为null。");
             if (string.IsNullOrEmpty(tel)) throw new ArgumentNullException("tel", "System.String 对象不能为null。");
-            string temp = new string(new char[]{'\r'});
             // Builds the voice-dial command, e.g. tel "10086" gives "ATD10086;\r", nine bytes. The
             // trailing semicolon makes it a voice call.
-            string s = string.Format("ATD{0};{1}", tel, temp);
-            char[] cs = s.ToCharArray();
-            byte[] bytes = new byte[s.Length];
+            string command = string.Format("ATD{0};\r", tel);
+            byte[] bytes = new byte[command.Length];
             int i = 0;
-            foreach(char c in cs)
+            foreach(char c in command)
             {
                 // Convert.ToByte throws OverflowException for any character above 255, so the
                 // number must be single-byte text.
@@ -95,14 +92,13 @@ namespace Mobile.Gsm
             // skipped and EMPTY is returned.
             if (ar.CompletedSynchronously)
             {
-                MemoryStream memoryStream = new MemoryStream(buffer);
                 // The whole 4096-byte buffer is decoded, zero bytes included; it was cleared before
                 // this call, so only this reply is matched.
-                string str = Encoding.ASCII.GetString(memoryStream.ToArray());
+                string reply = Encoding.ASCII.GetString(buffer);
 
-                if (str.Length > 0)
+                if (reply.Length > 0)
                 {
-                    response = GetResponseFromStrings(str);
+                    response = GetResponseFromStrings(reply);
                 }
             }
             return response;

@@ -1,5 +1,4 @@
 using System;
-using System.Linq;
 using System.Text;
 using System.IO;
 using System.Diagnostics;
@@ -27,12 +26,10 @@ namespace Mobile.Gsm.Call
         {
             if (null == stream) throw new ArgumentNullException("stream", "System.IO.Stream 对象不能为null。");
             if (string.IsNullOrEmpty(tel)) throw new ArgumentNullException("tel", "System.String 对象不能为null。");
-            string temp = new string(new char[] { '\r' });
-            string s = string.Format("ATD{0};{1}", tel, temp);
-            char[] cs = s.ToCharArray();
-            byte[] bytes = new byte[s.Length];
+            string command = string.Format("ATD{0};\r", tel);
+            byte[] bytes = new byte[command.Length];
             int i = 0;
-            foreach (char c in cs)
+            foreach (char c in command)
             {
                 bytes[i] = Convert.ToByte(c);
                 i++;
@@ -47,14 +44,13 @@ namespace Mobile.Gsm.Call
             // is returned.
             if (ar.CompletedSynchronously)
             {
-                MemoryStream memoryStream = new MemoryStream(buffer);
                 // Decodes the full shared buffer, cleared before this call.
-                string str = Encoding.ASCII.GetString(memoryStream.ToArray());
+                string reply = Encoding.ASCII.GetString(buffer);
 
-                if (str.Length > 0)
+                if (reply.Length > 0)
                 {
                     // Reuses the instance class's matching, whose first matching check wins.
-                    response = Mobile.Gsm.Gsm.GetResponseFromStrings(str);
+                    response = Mobile.Gsm.Gsm.GetResponseFromStrings(reply);
                 }
             }
             return response;
@@ -91,6 +87,6 @@ namespace Mobile.Gsm.Call
                 }
             }
         }
-                #endregion
+        #endregion
     }
 }
