@@ -230,7 +230,7 @@ Namespace Drawing
             ' maps the rectangle onto itself. For (10, 20, 100, 30) the translation is (120, 70),
             ' and (10, 20) lands on (110, 50), the bottom-right corner. The text therefore comes
             ' out upside down inside the same rectangle.
-            g.TranslateTransform(CSng(drawRect.Left * 2 + drawRect.Width), CSng(drawRect.Top * 2 + drawRect.Height))
+            g.TranslateTransform(drawRect.Left * 2 + drawRect.Width, drawRect.Top * 2 + drawRect.Height)
             g.RotateTransform(180)
             g.DrawString(drawText, drawFont, drawBrush, drawRect, drawFormat)
             g.EndContainer(state)
@@ -837,73 +837,69 @@ Namespace Drawing
         Public Shared Sub DrawDragIndexCursor(ByVal g As Graphics, ByVal brush As Brush, ByVal rc As Rectangle, ByVal dir As Direction, ByVal pp As PlacedPosition)
             ' Each marker is two arrowheads plus a 2-pixel line between them. Where the second and
             ' third points coincide, the four-point polygon is a triangle.
-            Dim m_posArr1 As PointF() = New PointF(3) {}
-            Dim m_posArr2 As PointF() = New PointF(3) {}
-            Dim m_posArr3 As PointF() = New PointF(1) {}
+            Dim startArrow As PointF() = New PointF(3) {}
+            Dim endArrow As PointF() = New PointF(3) {}
+            Dim line As PointF() = New PointF(1) {}
             If dir = Direction.Horizontal Then
                 ' In a horizontal bar, Back marks the bottom edge and Front the top edge. In a
                 ' vertical bar, Front marks the left edge and Back the right edge.
                 Select Case pp
                     Case PlacedPosition.Back
-                        m_posArr1(0) = New PointF(rc.Left, rc.Bottom - 5)
-                        m_posArr1(1) = New PointF(rc.Left + 3, rc.Bottom - 2)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Bottom - 2)
-                        m_posArr1(3) = New PointF(rc.Left, rc.Bottom + 2)
-                        m_posArr2(0) = New PointF(rc.Right, rc.Bottom - 5)
-                        m_posArr2(1) = New PointF(rc.Right - 3, rc.Bottom - 2)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Bottom - 2)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Bottom + 2)
-                        m_posArr3(0) = New PointF(rc.Left, rc.Bottom - 1)
-                        m_posArr3(1) = New PointF(rc.Right, rc.Bottom - 1)
-                        Exit Select
+                        startArrow(0) = New PointF(rc.Left, rc.Bottom - 5)
+                        startArrow(1) = New PointF(rc.Left + 3, rc.Bottom - 2)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Bottom - 2)
+                        startArrow(3) = New PointF(rc.Left, rc.Bottom + 2)
+                        endArrow(0) = New PointF(rc.Right, rc.Bottom - 5)
+                        endArrow(1) = New PointF(rc.Right - 3, rc.Bottom - 2)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Bottom - 2)
+                        endArrow(3) = New PointF(rc.Right, rc.Bottom + 2)
+                        line(0) = New PointF(rc.Left, rc.Bottom - 1)
+                        line(1) = New PointF(rc.Right, rc.Bottom - 1)
                     Case PlacedPosition.Front
-                        m_posArr1(0) = New PointF(rc.Left, rc.Top - 2)
-                        m_posArr1(1) = New PointF(rc.Left + 3, rc.Top + 1)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Top + 2)
-                        m_posArr1(3) = New PointF(rc.Left, rc.Top + 5)
-                        m_posArr2(0) = New PointF(rc.Right, rc.Top - 2)
-                        m_posArr2(1) = New PointF(rc.Right - 3, rc.Top + 1)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Top + 2)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Top + 5)
-                        m_posArr3(0) = New PointF(rc.Left, rc.Top + 2)
-                        m_posArr3(1) = New PointF(rc.Right, rc.Top + 2)
-                        Exit Select
+                        startArrow(0) = New PointF(rc.Left, rc.Top - 2)
+                        startArrow(1) = New PointF(rc.Left + 3, rc.Top + 1)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Top + 2)
+                        startArrow(3) = New PointF(rc.Left, rc.Top + 5)
+                        endArrow(0) = New PointF(rc.Right, rc.Top - 2)
+                        endArrow(1) = New PointF(rc.Right - 3, rc.Top + 1)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Top + 2)
+                        endArrow(3) = New PointF(rc.Right, rc.Top + 5)
+                        line(0) = New PointF(rc.Left, rc.Top + 2)
+                        line(1) = New PointF(rc.Right, rc.Top + 2)
                 End Select
             Else
                 Select Case pp
                     Case PlacedPosition.Front
-                        m_posArr1(0) = New PointF(rc.Left + 7, rc.Top)
-                        m_posArr1(1) = New PointF(rc.Left + 4, rc.Top + 3)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Top + 3)
-                        m_posArr1(3) = New PointF(rc.Left + 1, rc.Top)
-                        m_posArr2(0) = New PointF(rc.Left, rc.Bottom)
-                        m_posArr2(1) = New PointF(rc.Left + 3, rc.Bottom - 3)
-                        m_posArr2(2) = New PointF(rc.Left + 5, rc.Bottom - 3)
-                        m_posArr2(3) = New PointF(rc.Left + 7, rc.Bottom)
-                        m_posArr3(0) = New PointF(rc.Left + 4, rc.Top)
-                        m_posArr3(1) = New PointF(rc.Left + 4, rc.Bottom)
-                        Exit Select
+                        startArrow(0) = New PointF(rc.Left + 7, rc.Top)
+                        startArrow(1) = New PointF(rc.Left + 4, rc.Top + 3)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Top + 3)
+                        startArrow(3) = New PointF(rc.Left + 1, rc.Top)
+                        endArrow(0) = New PointF(rc.Left, rc.Bottom)
+                        endArrow(1) = New PointF(rc.Left + 3, rc.Bottom - 3)
+                        endArrow(2) = New PointF(rc.Left + 5, rc.Bottom - 3)
+                        endArrow(3) = New PointF(rc.Left + 7, rc.Bottom)
+                        line(0) = New PointF(rc.Left + 4, rc.Top)
+                        line(1) = New PointF(rc.Left + 4, rc.Bottom)
                     Case PlacedPosition.Back
-                        m_posArr1(0) = New PointF(rc.Right - 7, rc.Top)
-                        m_posArr1(1) = New PointF(rc.Right, rc.Top)
-                        m_posArr1(2) = New PointF(rc.Right - 3, rc.Top + 3)
-                        m_posArr1(3) = New PointF(rc.Right - 4, rc.Top + 3)
-                        m_posArr2(0) = New PointF(rc.Right - 7, rc.Bottom)
-                        m_posArr2(1) = New PointF(rc.Right - 4, rc.Bottom - 4)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Bottom)
-                        m_posArr3(0) = New PointF(rc.Right - 4, rc.Top)
-                        m_posArr3(1) = New PointF(rc.Right - 4, rc.Bottom)
-                        Exit Select
+                        startArrow(0) = New PointF(rc.Right - 7, rc.Top)
+                        startArrow(1) = New PointF(rc.Right, rc.Top)
+                        startArrow(2) = New PointF(rc.Right - 3, rc.Top + 3)
+                        startArrow(3) = New PointF(rc.Right - 4, rc.Top + 3)
+                        endArrow(0) = New PointF(rc.Right - 7, rc.Bottom)
+                        endArrow(1) = New PointF(rc.Right - 4, rc.Bottom - 4)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
+                        endArrow(3) = New PointF(rc.Right, rc.Bottom)
+                        line(0) = New PointF(rc.Right - 4, rc.Top)
+                        line(1) = New PointF(rc.Right - 4, rc.Bottom)
                 End Select
             End If
 
             ' PlacedPosition.None leaves the arrays at their default points, so nothing is drawn.
             If pp <> PlacedPosition.None Then
-                g.FillPolygon(brush, m_posArr1)
-                g.FillPolygon(brush, m_posArr2)
+                g.FillPolygon(brush, startArrow)
+                g.FillPolygon(brush, endArrow)
                 Using pen As New Pen(brush, 2)
-                    g.DrawLine(pen, m_posArr3(0), m_posArr3(1))
+                    g.DrawLine(pen, line(0), line(1))
                 End Using
             End If
         End Sub
@@ -924,81 +920,81 @@ Namespace Drawing
         ''' </summary>
         Public Shared Function DrawDragIndexCursor(ByVal g As Graphics, ByVal rc As Rectangle, ByVal brush As Brush, ByVal dir As Direction, ByVal cursorPos As Point, ByVal current As Integer) As PlacedPosition
             Dim pp As PlacedPosition = PlacedPosition.None
-            Dim m_posArr1 As PointF() = New PointF(3) {}
-            Dim m_posArr2 As PointF() = New PointF(3) {}
-            Dim m_posArr3 As PointF() = New PointF(1) {}
+            Dim startArrow As PointF() = New PointF(3) {}
+            Dim endArrow As PointF() = New PointF(3) {}
+            Dim line As PointF() = New PointF(1) {}
             If dir = Direction.Horizontal Then
                 If current > 0 Then
                     If cursorPos.Y > (rc.Top + rc.Height \ 2) AndAlso cursorPos.Y <= rc.Bottom Then
                         ' This marker sits 2 pixels further inside than the one drawn by the
                         ' PlacedPosition overload (line at Bottom - 3 instead of Bottom - 1).
-                        m_posArr1(0) = New PointF(rc.Left, rc.Bottom - 7)
-                        m_posArr1(1) = New PointF(rc.Left + 3, rc.Bottom - 4)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Bottom - 4)
-                        m_posArr1(3) = New PointF(rc.Left, rc.Bottom)
-                        m_posArr2(0) = New PointF(rc.Right, rc.Bottom - 7)
-                        m_posArr2(1) = New PointF(rc.Right - 3, rc.Bottom - 4)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Bottom)
-                        m_posArr3(0) = New PointF(rc.Left, rc.Bottom - 3)
-                        m_posArr3(1) = New PointF(rc.Right, rc.Bottom - 3)
+                        startArrow(0) = New PointF(rc.Left, rc.Bottom - 7)
+                        startArrow(1) = New PointF(rc.Left + 3, rc.Bottom - 4)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Bottom - 4)
+                        startArrow(3) = New PointF(rc.Left, rc.Bottom)
+                        endArrow(0) = New PointF(rc.Right, rc.Bottom - 7)
+                        endArrow(1) = New PointF(rc.Right - 3, rc.Bottom - 4)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
+                        endArrow(3) = New PointF(rc.Right, rc.Bottom)
+                        line(0) = New PointF(rc.Left, rc.Bottom - 3)
+                        line(1) = New PointF(rc.Right, rc.Bottom - 3)
                         pp = PlacedPosition.Back
                     End If
                 End If
 
                 If current < 0 Then
                     If cursorPos.Y >= rc.Top AndAlso cursorPos.Y < (rc.Top + rc.Height \ 2) Then
-                        m_posArr1(0) = New PointF(rc.Left, rc.Top)
-                        m_posArr1(1) = New PointF(rc.Left + 3, rc.Top + 3)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Top + 4)
-                        m_posArr1(3) = New PointF(rc.Left, rc.Top + 7)
-                        m_posArr2(0) = New PointF(rc.Right, rc.Top)
-                        m_posArr2(1) = New PointF(rc.Right - 3, rc.Top + 3)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Top + 4)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Top + 7)
-                        m_posArr3(0) = New PointF(rc.Left, rc.Top + 4)
-                        m_posArr3(1) = New PointF(rc.Right, rc.Top + 4)
+                        startArrow(0) = New PointF(rc.Left, rc.Top)
+                        startArrow(1) = New PointF(rc.Left + 3, rc.Top + 3)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Top + 4)
+                        startArrow(3) = New PointF(rc.Left, rc.Top + 7)
+                        endArrow(0) = New PointF(rc.Right, rc.Top)
+                        endArrow(1) = New PointF(rc.Right - 3, rc.Top + 3)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Top + 4)
+                        endArrow(3) = New PointF(rc.Right, rc.Top + 7)
+                        line(0) = New PointF(rc.Left, rc.Top + 4)
+                        line(1) = New PointF(rc.Right, rc.Top + 4)
                         pp = PlacedPosition.Front
                     End If
                 End If
             Else
                 If current < 0 Then
                     If cursorPos.X < (rc.Left + rc.Width \ 2) Then
-                        m_posArr1(0) = New PointF(rc.Left + 7, rc.Top)
-                        m_posArr1(1) = New PointF(rc.Left + 4, rc.Top + 3)
-                        m_posArr1(2) = New PointF(rc.Left + 3, rc.Top + 3)
-                        m_posArr1(3) = New PointF(rc.Left + 1, rc.Top)
-                        m_posArr2(0) = New PointF(rc.Left, rc.Bottom)
-                        m_posArr2(1) = New PointF(rc.Left + 3, rc.Bottom - 3)
-                        m_posArr2(2) = New PointF(rc.Left + 5, rc.Bottom - 3)
-                        m_posArr2(3) = New PointF(rc.Left + 7, rc.Bottom)
-                        m_posArr3(0) = New PointF(rc.Left + 4, rc.Top)
-                        m_posArr3(1) = New PointF(rc.Left + 4, rc.Bottom)
+                        startArrow(0) = New PointF(rc.Left + 7, rc.Top)
+                        startArrow(1) = New PointF(rc.Left + 4, rc.Top + 3)
+                        startArrow(2) = New PointF(rc.Left + 3, rc.Top + 3)
+                        startArrow(3) = New PointF(rc.Left + 1, rc.Top)
+                        endArrow(0) = New PointF(rc.Left, rc.Bottom)
+                        endArrow(1) = New PointF(rc.Left + 3, rc.Bottom - 3)
+                        endArrow(2) = New PointF(rc.Left + 5, rc.Bottom - 3)
+                        endArrow(3) = New PointF(rc.Left + 7, rc.Bottom)
+                        line(0) = New PointF(rc.Left + 4, rc.Top)
+                        line(1) = New PointF(rc.Left + 4, rc.Bottom)
                         pp = PlacedPosition.Front
                     End If
                 End If
 
                 If current > 0 Then
                     If cursorPos.X > (rc.Left + rc.Width \ 2) Then
-                        m_posArr1(0) = New PointF(rc.Right - 7, rc.Top)
-                        m_posArr1(1) = New PointF(rc.Right, rc.Top)
-                        m_posArr1(2) = New PointF(rc.Right - 3, rc.Top + 3)
-                        m_posArr1(3) = New PointF(rc.Right - 4, rc.Top + 3)
-                        m_posArr2(0) = New PointF(rc.Right - 7, rc.Bottom)
-                        m_posArr2(1) = New PointF(rc.Right - 4, rc.Bottom - 4)
-                        m_posArr2(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
-                        m_posArr2(3) = New PointF(rc.Right, rc.Bottom)
-                        m_posArr3(0) = New PointF(rc.Right - 4, rc.Top)
-                        m_posArr3(1) = New PointF(rc.Right - 4, rc.Bottom)
+                        startArrow(0) = New PointF(rc.Right - 7, rc.Top)
+                        startArrow(1) = New PointF(rc.Right, rc.Top)
+                        startArrow(2) = New PointF(rc.Right - 3, rc.Top + 3)
+                        startArrow(3) = New PointF(rc.Right - 4, rc.Top + 3)
+                        endArrow(0) = New PointF(rc.Right - 7, rc.Bottom)
+                        endArrow(1) = New PointF(rc.Right - 4, rc.Bottom - 4)
+                        endArrow(2) = New PointF(rc.Right - 3, rc.Bottom - 4)
+                        endArrow(3) = New PointF(rc.Right, rc.Bottom)
+                        line(0) = New PointF(rc.Right - 4, rc.Top)
+                        line(1) = New PointF(rc.Right - 4, rc.Bottom)
                         pp = PlacedPosition.Back
                     End If
                 End If
             End If
 
-            g.FillPolygon(brush, m_posArr1)
-            g.FillPolygon(brush, m_posArr2)
+            g.FillPolygon(brush, startArrow)
+            g.FillPolygon(brush, endArrow)
             Using pen As New Pen(brush, 2)
-                g.DrawLine(pen, m_posArr3(0), m_posArr3(1))
+                g.DrawLine(pen, line(0), line(1))
             End Using
             Return pp
 
@@ -1173,14 +1169,13 @@ Namespace Drawing
             Select Case bdf
 
 
-                Case boarddistorflags.None '4个直角
+                Case BoardDistorFlags.None '4个直角
 
                     pts = New Point(3) {}
                     pts(0) = New Point(rect.Left, rect.Top)
                     pts(1) = New Point(rect.Right, rect.Top)
                     pts(2) = New Point(rect.Right, rect.Bottom)
                     pts(3) = New Point(rect.Left, rect.Bottom)
-                    Exit Select
 
                 Case BoardDistorFlags.All '4个锐角
                     pts = New Point(11) {}
@@ -1199,11 +1194,10 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left, rect.Bottom - 1)
                     pts(10) = New Point(rect.Left, rect.Top + 1)
                     pts(11) = New Point(rect.Left + 1, rect.Top + 1)
-                    Exit Select
 
                 ' Only the right corners are notched here. The left side is inset one pixel
                 ' between the top and bottom rows.
-                Case boarddistorflags.TopBottom
+                Case BoardDistorFlags.TopBottom
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1220,9 +1214,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(10) = New Point(rect.Left + 1, rect.Top + 1)
                     pts(11) = New Point(rect.Left, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.LeftRight
+                Case BoardDistorFlags.LeftRight
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1239,9 +1232,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 1, rect.Bottom)
                     pts(10) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(11) = New Point(rect.Left, rect.Bottom - 1)
-                    Exit Select
 
-                Case boarddistorflags.Top
+                Case BoardDistorFlags.Top
                     pts = New Point(7) {}
                     pts(0) = New Point(rect.Left, rect.Top)
                     pts(1) = New Point(rect.Right - 1, rect.Top)
@@ -1251,9 +1243,8 @@ Namespace Drawing
                     pts(5) = New Point(rect.Left + 1, rect.Bottom)
                     pts(6) = New Point(rect.Left + 1, rect.Top + 1)
                     pts(7) = New Point(rect.Left, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.Bottom
+                Case BoardDistorFlags.Bottom
                     pts = New Point(7) {}
                     pts(0) = New Point(rect.Left + 1, rect.Top)
                     pts(1) = New Point(rect.Right, rect.Top)
@@ -1263,9 +1254,8 @@ Namespace Drawing
                     pts(5) = New Point(rect.Left, rect.Bottom)
                     pts(6) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(7) = New Point(rect.Left, rect.Bottom - 1)
-                    Exit Select
 
-                Case boarddistorflags.Left
+                Case BoardDistorFlags.Left
                     pts = New Point(7) {}
                     pts(0) = New Point(rect.Left, rect.Top)
                     pts(1) = New Point(rect.Left + 1, rect.Top)
@@ -1275,9 +1265,8 @@ Namespace Drawing
                     pts(5) = New Point(rect.Left + 1, rect.Bottom)
                     pts(6) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(7) = New Point(rect.Left, rect.Bottom - 1)
-                    Exit Select
 
-                Case boarddistorflags.Right
+                Case BoardDistorFlags.Right
                     pts = New Point(7) {}
                     pts(0) = New Point(rect.Left, rect.Top + 1)
                     pts(1) = New Point(rect.Right - 1, rect.Top + 1)
@@ -1287,7 +1276,6 @@ Namespace Drawing
                     pts(5) = New Point(rect.Right - 1, rect.Bottom - 1)
                     pts(6) = New Point(rect.Right - 1, rect.Bottom)
                     pts(7) = New Point(rect.Left, rect.Bottom)
-                    Exit Select
             End Select
 
             Dim gp As New GraphicsPath()
@@ -1353,15 +1341,14 @@ Namespace Drawing
             Dim rect As Rectangle = rectangle
             Dim pts As Point() = Nothing
             Select Case bdf
-                Case boarddistorflags.None
+                Case BoardDistorFlags.None
                     pts = New Point(3) {}
                     pts(0) = New Point(rect.Left, rect.Top)
                     pts(1) = New Point(rect.Right, rect.Top)
                     pts(2) = New Point(rect.Right, rect.Bottom)
                     pts(3) = New Point(rect.Left, rect.Bottom)
-                    Exit Select
 
-                Case boarddistorflags.All
+                Case BoardDistorFlags.All
                     pts = New Point(11) {}
                     pts(0) = New Point(rect.Left + 1, rect.Top)
                     pts(1) = New Point(rect.Right - 1, rect.Top)
@@ -1377,9 +1364,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left, rect.Bottom - 1)
                     pts(10) = New Point(rect.Left, rect.Top + 1)
                     pts(11) = New Point(rect.Left + 1, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.TopBottom
+                Case BoardDistorFlags.TopBottom
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1396,9 +1382,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(10) = New Point(rect.Left + 1, rect.Top + 1)
                     pts(11) = New Point(rect.Left, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.LeftRight
+                Case BoardDistorFlags.LeftRight
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1415,9 +1400,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 1, rect.Bottom)
                     pts(10) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(11) = New Point(rect.Left, rect.Bottom - 1)
-                    Exit Select
 
-                Case boarddistorflags.Top
+                Case BoardDistorFlags.Top
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1434,9 +1418,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 2, rect.Bottom - 2)
                     pts(10) = New Point(rect.Left + 2, rect.Top + 2)
                     pts(11) = New Point(rect.Left + 1, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.Bottom
+                Case BoardDistorFlags.Bottom
                     pts = New Point(11) {}
 
                     pts(0) = New Point(rect.Left + 4, rect.Top)
@@ -1453,9 +1436,8 @@ Namespace Drawing
                     pts(9) = New Point(rect.Left + 2, rect.Bottom - 2)
                     pts(10) = New Point(rect.Left + 2, rect.Top + 2)
                     pts(11) = New Point(rect.Left + 3, rect.Top + 1)
-                    Exit Select
 
-                Case boarddistorflags.Left
+                Case BoardDistorFlags.Left
                     pts = New Point(7) {}
 
                     pts(0) = New Point(rect.Left, rect.Top)
@@ -1467,9 +1449,8 @@ Namespace Drawing
                     pts(5) = New Point(rect.Left + 1, rect.Bottom)
                     pts(6) = New Point(rect.Left + 1, rect.Bottom - 1)
                     pts(7) = New Point(rect.Left, rect.Bottom - 1)
-                    Exit Select
 
-                Case boarddistorflags.Right
+                Case BoardDistorFlags.Right
                     pts = New Point(7) {}
 
                     pts(0) = New Point(rect.Left, rect.Top + 1)
@@ -1481,7 +1462,6 @@ Namespace Drawing
                     pts(5) = New Point(rect.Right - 1, rect.Bottom - 1)
                     pts(6) = New Point(rect.Right - 1, rect.Bottom)
                     pts(7) = New Point(rect.Left, rect.Bottom)
-                    Exit Select
             End Select
 
             Dim gp As New GraphicsPath()
