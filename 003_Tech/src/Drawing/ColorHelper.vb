@@ -139,7 +139,7 @@ Namespace Drawing
 		    Dim g As Byte = CByte(Fix(dg))
 		    Dim b As Byte = CByte(Fix(db))
 
-		    Return Color.FromArgb(255, CType(r, Integer), CType(g, Integer), CType(b, Integer))
+		    Return Color.FromArgb(255, r, g, b)
 	    End Function
 
 	    ''' <summary>

@@ -58,7 +58,7 @@ Namespace Drawing
                 rc = New RectangleF(PointF.Empty, sz)
             Finally
                 ' g wraps hdc, so it is disposed before hdc is handed back below.
-                If Not g Is Nothing Then CType(g, IDisposable).Dispose()
+                If Not g Is Nothing Then g.Dispose()
             End Try
             If Not graphics Is Nothing Then
                 graphics.ReleaseHdc(hdc)
