@@ -104,25 +104,25 @@ Namespace Windows.Forms
             MyBase.OnPaint(e)
 
             Using brush As Brush = New SolidBrush(colorValue)
-                Dim rectangle1 As Rectangle
+                Dim swatch As Rectangle
                 If colorPickerImageValue = ColorPickerImages.None Then
                     ' With no icon the swatch fills the button, inset 3 px left and right and 4 px
                     ' top and bottom. A 23x22 button gives a 17x14 swatch.
-                    rectangle1 = New Rectangle(Me.ButtonBounds.Left + 3, Me.ButtonBounds.Top + 4, _
+                    swatch = New Rectangle(Me.ButtonBounds.Left + 3, Me.ButtonBounds.Top + 4, _
                                      Me.ButtonBounds.Width - 6, Me.ButtonBounds.Height - 8)
-                    e.Graphics.FillRectangle(brush, rectangle1)
+                    e.Graphics.FillRectangle(brush, swatch)
                 Else
                     ' With an icon only a 4 px strip is drawn, ending 3 px above the bottom edge.
                     ' A bottom of 22 fills rows 15 to 18.
-                    rectangle1 = New Rectangle(Me.ButtonBounds.Left + 2, Me.ButtonBounds.Bottom - 7, _
+                    swatch = New Rectangle(Me.ButtonBounds.Left + 2, Me.ButtonBounds.Bottom - 7, _
                                     Me.ButtonBounds.Width - 4, 4)
-                    e.Graphics.FillRectangle(brush, rectangle1)
+                    e.Graphics.FillRectangle(brush, swatch)
                 End If
 
                 ' Empty and transparent fills draw nothing visible, so an outline marks the
                 ' swatch.
                 If colorValue = Color.Empty OrElse colorValue = Color.Transparent Then
-                    e.Graphics.DrawRectangle(SystemPens.ButtonShadow, rectangle1)
+                    e.Graphics.DrawRectangle(SystemPens.ButtonShadow, swatch)
                 End If
             End Using
         End Sub
