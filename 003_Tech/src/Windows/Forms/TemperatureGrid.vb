@@ -411,9 +411,7 @@ Namespace Windows.Forms
                 End If
             Next
 
-            Dim temp As Single = GetTemperatureFromPoint(p1)
-
-            Return temp
+            Return GetTemperatureFromPoint(p1)
         End Function
 
         Private Function GetMin() As Single
@@ -426,9 +424,7 @@ Namespace Windows.Forms
                 End If
             Next
 
-            Dim temp As Single = GetTemperatureFromPoint(p1)
-
-            Return temp
+            Return GetTemperatureFromPoint(p1)
         End Function
 
         Private Function GetPointFromTemperature(ByVal temp As Single, ByVal x1 As Single) As PointF
@@ -436,17 +432,13 @@ Namespace Windows.Forms
             ' row. With a row of 7.6, min 15 and step 7.5, 30 degrees lands 19.0 below y_start,
             ' which is the middle line.
             Dim y1 As Single = y_start + 4 * y + y / 2.0F - (temp - _displayMinTemperature) * y / y_t
-            Dim pos As New PointF(x1, y1)
-
-            Return pos
+            Return New PointF(x1, y1)
         End Function
 
         Private Function GetTemperatureFromPoint(ByVal pos As PointF) As Single
             ' Exact inverse of GetPointFromTemperature under the same scale. A stored point only
             ' stays meaningful while the scale it was made with is current.
-            Dim temp As Single = ((y_start + 4 * y + y / 2.0F - pos.Y) * y_t) / y + _displayMinTemperature
-
-            Return temp
+            Return ((y_start + 4 * y + y / 2.0F - pos.Y) * y_t) / y + _displayMinTemperature
         End Function
 
         ''' <summary>
