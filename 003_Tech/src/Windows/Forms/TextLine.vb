@@ -146,8 +146,8 @@ Public Class TextLine
         End Using
     End Sub
 
-    Private Sub DrawShape(ByVal e As Graphics, ByVal hp As Pen, ByVal lp As Pen, ByVal textDirection As Direction)
-        Dim size As SizeF = e.MeasureString(Me.Text, Me.Font)
+    Private Sub DrawShape(ByVal g As Graphics, ByVal hp As Pen, ByVal lp As Pen, ByVal textDirection As Direction)
+        Dim size As SizeF = g.MeasureString(Me.Text, Me.Font)
         ' Integer division puts the line at the middle of the first text line. Example:
         ' Font.Height 17 gives 8, so the two lines fall at y 8 and 9.
         Dim halfHeight As Single = Me.Font.Height \ 2
@@ -163,31 +163,31 @@ Public Class TextLine
                 Select Case Me._textAlign
                     Case TextAligns.LeftTop
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
                         End If
                         ' The line starts where the measured text ends. With empty text the
                         ' measured width is 0, so the line spans the full width.
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left + size.Width, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left + size.Width, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight + 1))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left + size.Width, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left + size.Width, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight + 1))
 
                     Case TextAligns.RightButtom
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top), sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top), sf)
                         End If
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight + 1))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right - size.Width, ClientRectangle.Top + halfHeight + 1))
 
                     Case TextAligns.Center
                         If Me.Text.Length > 0 Then
                             ' (Right - width) / 2 is the text's left edge, because
                             ' ClientRectangle.Left is always 0. Example: Right 200 and text width
                             ' 60 put the text at 70, with lines from 0 to 70 and from 130 to 200.
-                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top), sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top), sf)
                         End If
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight + 1))
-                        e.DrawLine(lp, New PointF((ClientRectangle.Right + size.Width) / 2, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight))
-                        e.DrawLine(hp, New PointF((ClientRectangle.Right + size.Width) / 2, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight + 1))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left, ClientRectangle.Top + halfHeight + 1), New PointF((ClientRectangle.Right - size.Width) / 2, ClientRectangle.Top + halfHeight + 1))
+                        g.DrawLine(lp, New PointF((ClientRectangle.Right + size.Width) / 2, ClientRectangle.Top + halfHeight), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight))
+                        g.DrawLine(hp, New PointF((ClientRectangle.Right + size.Width) / 2, ClientRectangle.Top + halfHeight + 1), New PointF(ClientRectangle.Right, ClientRectangle.Top + halfHeight + 1))
                 End Select
             Case Tech.Windows.Forms.Direction.Vertical
                 ' The text is rotated, but size still comes from a horizontal measurement. Its
@@ -196,28 +196,28 @@ Public Class TextLine
                 Select Case Me._textAlign
                     Case TextAligns.LeftTop
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, Me.ClientRectangle, sf)
                         End If
                         ' In vertical mode the lines run at x = halfHeight and halfHeight + 1,
                         ' starting below the text.
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top + size.Width), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top + size.Width), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top + size.Width), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top + size.Width), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom))
 
                     Case TextAligns.RightButtom
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, ClientRectangle.Bottom - size.Width), sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, ClientRectangle.Bottom - size.Width), sf)
                         End If
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom - size.Width))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom - size.Width))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom - size.Width))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom - size.Width))
 
                     Case TextAligns.Center
                         If Me.Text.Length > 0 Then
-                            e.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, (ClientRectangle.Bottom - size.Width) / 2), sf)
+                            g.DrawString(Me.Text, Me.Font, textBrush, New PointF(ClientRectangle.Left, (ClientRectangle.Bottom - size.Width) / 2), sf)
                         End If
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, (ClientRectangle.Bottom - size.Width) / 2))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom - size.Width) / 2))
-                        e.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, (ClientRectangle.Bottom + size.Width) / 2), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom))
-                        e.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom + size.Width) / 2), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight, (ClientRectangle.Bottom - size.Width) / 2))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Top), New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom - size.Width) / 2))
+                        g.DrawLine(lp, New PointF(ClientRectangle.Left + halfHeight, (ClientRectangle.Bottom + size.Width) / 2), New PointF(ClientRectangle.Left + halfHeight, ClientRectangle.Bottom))
+                        g.DrawLine(hp, New PointF(ClientRectangle.Left + halfHeight + 1, (ClientRectangle.Bottom + size.Width) / 2), New PointF(ClientRectangle.Left + halfHeight + 1, ClientRectangle.Bottom))
                 End Select
         End Select
         textBrush.Dispose()
