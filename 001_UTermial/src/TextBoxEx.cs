@@ -1,7 +1,5 @@
 using System;
-using System.Linq;
 using System.Windows.Forms;
-using System.Runtime.InteropServices;
 
 namespace UTermial
 {
@@ -104,24 +102,24 @@ namespace UTermial
                 cr.cpMin = result;
                 // Characters of this kind in the text may have no match in the search string, so
                 // the highlight end must step over them rather than use result plus str.Length.
-                char s = 'ـ';
-                string str1 = Text;
+                char kashida = 'ـ';
+                string text = Text;
                 // This checks only the first str.Length characters from the hit for the character.
-                int s1 = str1.Substring(result, str.Length).IndexOf(s);
-                if (s1 == -1)
+                int kashidaIndex = text.Substring(result, str.Length).IndexOf(kashida);
+                if (kashidaIndex == -1)
                 {
                     cr.cpMax = result + str.Length;
                 }
                 else
                 {
                     int i;
-                    int index = result + s1;
-                    for (i = s1; i < str.Length; i++)
+                    int index = result + kashidaIndex;
+                    for (i = kashidaIndex; i < str.Length; i++)
                     {
                         // Each text character of this kind lines up with no search character, so
                         // index moves past it before matching the next one.
-                        for (; str1[index] == s && str[i] != s; index++);
-                            index++;
+                        for (; text[index] == kashida && str[i] != kashida; index++);
+                        index++;
                     }
                     cr.cpMax = index;
                 }
