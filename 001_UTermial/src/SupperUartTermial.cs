@@ -101,7 +101,7 @@ namespace UTermial
             asciiSetupPanel1.DisplayLocalCharChanged += new EventHandler(asciiSetupPanel1_DisplayLocalCharChanged);
             asciiSetupPanel1.NewLineCharIntoEndOfLineChanged += new EventHandler(asciiSetupPanel1_NewLineCharIntoEndOfLineChanged);
             asciiSetupPanel1.ConvertASCIIChanged += new EventHandler(asciiSetupPanel1_ConvertASCIIChanged);
-            asciiSetupPanel1.WordWarpChanged += new EventHandler(asciiSetupPanel1_WordWarpChanged);
+            asciiSetupPanel1.WordWrapChanged += new EventHandler(asciiSetupPanel1_WordWrapChanged);
             manualControlPanel1 = new ManualControlPanel(this);
 
             Application.Idle += new EventHandler(Application_Idle);
@@ -204,7 +204,7 @@ namespace UTermial
 
 
         #region 事件处理函数
-        private void asciiSetupPanel1_WordWarpChanged(object sender, EventArgs e)
+        private void asciiSetupPanel1_WordWrapChanged(object sender, EventArgs e)
         {
             tbTerminalData.WordWrap = asciiSetupPanel1.WordWrap;
         }
@@ -458,7 +458,7 @@ namespace UTermial
                 for (int i = tbTerminalData.Lines[tbTerminalData.Lines.Length - 1].Length; i > 0; i--)
                 {
                     // Each backspace is written as its own one-character string.
-                    serialPort1.Write(new string(new char[] { '\x8' }));
+                    serialPort1.Write("\x8");
                 }
             }
             tbTerminalData.Clear();
@@ -620,14 +620,9 @@ namespace UTermial
                                 }
                             }
 
-
-                            {
-                                byte[] array = Encoding.Unicode.GetBytes(data);
-                                data = Encoding.Unicode.GetString(array);
-                                // The port raises this event on its own thread; the text box is
-                                // changed on the UI thread.
-                                this.BeginInvoke(new MethodInvoker(delegate { tbTerminalData.AppendText(data); }));
-                            }
+                            // The port raises this event on its own thread; the text box is
+                            // changed on the UI thread.
+                            this.BeginInvoke(new MethodInvoker(delegate { tbTerminalData.AppendText(data); }));
 
                         }
                         // RxCounter counts raw bytes, not characters, and still grows while the

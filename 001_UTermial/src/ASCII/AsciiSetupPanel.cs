@@ -17,7 +17,7 @@ namespace UTermial.ASCII
         private GroupBox groupBox2;
         private CheckBox cbConvertASCII;
         private CheckBox cbNewLineCharIntoEndOfLine;
-        private CheckBox cbWordWarp;
+        private CheckBox cbWordWrap;
 
         private System.ComponentModel.IContainer components = null;
 
@@ -40,7 +40,7 @@ namespace UTermial.ASCII
             this.cbDisplayLocalChar = new System.Windows.Forms.CheckBox();
             this.cbNewLineCharByEndOfLine = new System.Windows.Forms.CheckBox();
             this.groupBox2 = new System.Windows.Forms.GroupBox();
-            this.cbWordWarp = new System.Windows.Forms.CheckBox();
+            this.cbWordWrap = new System.Windows.Forms.CheckBox();
             this.cbConvertASCII = new System.Windows.Forms.CheckBox();
             this.cbNewLineCharIntoEndOfLine = new System.Windows.Forms.CheckBox();
             this.groupBox1.SuspendLayout();
@@ -86,7 +86,7 @@ namespace UTermial.ASCII
             // 
             this.groupBox2.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left)
             | System.Windows.Forms.AnchorStyles.Right)));
-            this.groupBox2.Controls.Add(this.cbWordWarp);
+            this.groupBox2.Controls.Add(this.cbWordWrap);
             this.groupBox2.Controls.Add(this.cbConvertASCII);
             this.groupBox2.Controls.Add(this.cbNewLineCharIntoEndOfLine);
             this.groupBox2.Location = new System.Drawing.Point(5, 78);
@@ -96,16 +96,16 @@ namespace UTermial.ASCII
             this.groupBox2.TabStop = false;
             this.groupBox2.Text = "ASCII 码接收";
             // 
-            // cbWordWarp
+            // cbWordWrap
             // 
-            this.cbWordWarp.AutoSize = true;
-            this.cbWordWarp.Location = new System.Drawing.Point(10, 65);
-            this.cbWordWarp.Name = "cbWordWarp";
-            this.cbWordWarp.Size = new System.Drawing.Size(198, 16);
-            this.cbWordWarp.TabIndex = 0;
-            this.cbWordWarp.Text = "将超过终端宽度的行自动换行(&W)";
-            this.cbWordWarp.UseVisualStyleBackColor = true;
-            this.cbWordWarp.CheckedChanged += new System.EventHandler(this.OnParameterCheckedChanged);
+            this.cbWordWrap.AutoSize = true;
+            this.cbWordWrap.Location = new System.Drawing.Point(10, 65);
+            this.cbWordWrap.Name = "cbWordWrap";
+            this.cbWordWrap.Size = new System.Drawing.Size(198, 16);
+            this.cbWordWrap.TabIndex = 0;
+            this.cbWordWrap.Text = "将超过终端宽度的行自动换行(&W)";
+            this.cbWordWrap.UseVisualStyleBackColor = true;
+            this.cbWordWrap.CheckedChanged += new System.EventHandler(this.OnParameterCheckedChanged);
             // 
             // cbConvertASCII
             // 
@@ -165,7 +165,7 @@ namespace UTermial.ASCII
 
         private static readonly object EventConvertASCII = new object();
 
-        private static readonly object EventWordWarp = new object();
+        private static readonly object EventWordWrap = new object();
         
         
 
@@ -223,15 +223,15 @@ namespace UTermial.ASCII
 
 
         [System.ComponentModel.Description("将超过终端宽度的行自动换行"), System.ComponentModel.Category("设置参数")]
-        public event EventHandler WordWarpChanged
+        public event EventHandler WordWrapChanged
         {
             add
             {
-                this.Events.AddHandler(EventWordWarp, value);
+                this.Events.AddHandler(EventWordWrap, value);
             }
             remove
             {
-                this.Events.RemoveHandler(EventWordWarp, value);
+                this.Events.RemoveHandler(EventWordWrap, value);
             }
         }
         
@@ -343,21 +343,21 @@ namespace UTermial.ASCII
         }
 
         /// <summary>
-        /// This is backed by cbWordWarp. Its change event is WordWarpChanged, raised through
-        /// OnWorkWarpChanged.
+        /// This is backed by cbWordWrap. Its change event is WordWrapChanged, raised through
+        /// OnWordWrapChanged.
         /// </summary>
         [System.ComponentModel.Description("将超过终端宽度的行自动换行"), System.ComponentModel.DefaultValue(false), System.ComponentModel.Category("ASCII 码接收设置")]
         public bool WordWrap
         {
             get
             {
-                return this.cbWordWarp.Checked;
+                return this.cbWordWrap.Checked;
             }
             set
             {
-                if (cbWordWarp.Checked != value)
+                if (cbWordWrap.Checked != value)
                 {
-                    this.cbWordWarp.Checked = value;
+                    this.cbWordWrap.Checked = value;
                 }
             }
         }
@@ -409,9 +409,9 @@ namespace UTermial.ASCII
             }
         }
 
-        protected virtual void OnWorkWarpChanged(EventArgs e)
+        protected virtual void OnWordWrapChanged(EventArgs e)
         {
-            EventHandler handler = (EventHandler)this.Events[EventWordWarp];
+            EventHandler handler = (EventHandler)this.Events[EventWordWrap];
 
             if (handler != null)
             {
@@ -444,9 +444,9 @@ namespace UTermial.ASCII
             {
                 OnNewLineCharIntoEndOfLineChanged(e);
             }
-            else if (cbWordWarp == sender)
+            else if (cbWordWrap == sender)
             {
-                OnWorkWarpChanged(e);
+                OnWordWrapChanged(e);
             }
         }
 
