@@ -244,10 +244,7 @@ namespace UTermial
 
 		private byte uart_waitchar()
 		{
-			int iValue = this.seriaPort.ReadByte() ;
-			byte bValue = System.Convert.ToByte(iValue) ;
-
-			return bValue;
+			return System.Convert.ToByte(this.seriaPort.ReadByte()) ;
 		}
 
 		//	Xmodem取得数据

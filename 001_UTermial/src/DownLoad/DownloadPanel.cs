@@ -227,11 +227,11 @@ namespace UTermial.DownLoad
 				// 1024 bytes gets no unit suffix.
 				if(fileInfo.Length > 1048576)
 				{
-					strLength = String.Format("{0} Bytes ({1:N} MB)", fileInfo.Length, (float)fileInfo.Length / (float)(1048576)) ;
+					strLength = String.Format("{0} Bytes ({1:N} MB)", fileInfo.Length, (float)fileInfo.Length / 1048576) ;
 				}
 				else if(fileInfo.Length > 1024)
 				{
-					strLength = String.Format("{0} Bytes ({1:N} KB)", fileInfo.Length, (float)fileInfo.Length / (float)(1024)) ;
+					strLength = String.Format("{0} Bytes ({1:N} KB)", fileInfo.Length, (float)fileInfo.Length / 1024) ;
 				}
 
 				this.lbSelectedFileName.Text = String.Format("文 件 名:{0}\n大    小:{1}\n创建时间:{2}\n修改时间:{3}\n目    录:{4} ",
