@@ -328,13 +328,10 @@ namespace UTermial
             // Only spaces separate tokens. Tabs or newlines inside the text stay part of a token
             // and make it fail to parse.
             string[] strings = hexBytesStrings.Trim().Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
-            int count = strings.Length;
-            byte[] hexArray = new byte[count];
-            for (int i = 0, pos = 0; i < strings.Length; i++, pos++)
+            byte[] hexArray = new byte[strings.Length];
+            for (int i = 0; i < strings.Length; i++)
             {
-                string item = strings[i];
-                byte b = Convert.ToByte(item, 16);
-                hexArray.SetValue(b, pos);
+                hexArray[i] = Convert.ToByte(strings[i], 16);
             }
             return hexArray;
         }
