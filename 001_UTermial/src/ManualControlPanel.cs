@@ -256,7 +256,7 @@ namespace UTermial
         /// This must match the designer's initial tbSendBuffer.Text so that Enter recognises the
         /// placeholder and clears it.
         /// </summary>
-        private readonly string helpString1 = "“指令发送区”";
+        private readonly string helpString = "“指令发送区”";
 
         SupperUartTermial sut = null;
 
@@ -513,7 +513,7 @@ namespace UTermial
         /// </summary>
         private void tbSendBuffer_Enter(object sender, EventArgs e)
         {
-            if (helpString1.Equals(tbSendBuffer.Text) && Enabled)
+            if (helpString.Equals(tbSendBuffer.Text) && Enabled)
             {
                 tbSendBuffer.Text = "";
             }
@@ -532,7 +532,7 @@ namespace UTermial
         {
             if (tbSendBuffer.Text.Length == 0)
             {
-                tbSendBuffer.Text = helpString1;
+                tbSendBuffer.Text = helpString;
             }
         }
 
