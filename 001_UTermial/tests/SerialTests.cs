@@ -11,8 +11,8 @@ using static UTermial.Tests.Terminal;
 namespace UTermial.Tests
 {
     /// <summary>
-    /// The serial jobs (T3 to T8, and clear screen of T10) against the device stand-in at the far
-    /// end of the virtual serial pair.
+    /// Connecting, typing, receiving, sending, downloading, capturing and clearing the screen
+    /// against the device stand-in at the far end of the virtual serial pair.
     /// </summary>
     public class SerialTests
     {

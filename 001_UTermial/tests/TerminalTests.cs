@@ -11,8 +11,8 @@ using static UTermial.Tests.Terminal;
 namespace UTermial.Tests
 {
     /// <summary>
-    /// The terminal's jobs that need no device: start (T1), port settings (T2), find (T9), edit
-    /// and view (T10), through the main window as Main builds it.
+    /// What the terminal does without a device: start, port settings, find, edit and view,
+    /// through the main window as Main builds it.
     /// </summary>
     public class TerminalTests
     {
