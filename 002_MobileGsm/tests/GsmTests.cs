@@ -7,7 +7,7 @@ using Xunit;
 namespace MobileGsm.Tests
 {
     /// <summary>
-    /// Dialling a number (G1) through both Gsm classes against the modem stand-in, then the reply
+    /// Dialling a number through both Gsm classes against the modem stand-in, then the reply
     /// rules and the argument checks.
     /// </summary>
     public class GsmTests
