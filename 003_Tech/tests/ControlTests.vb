@@ -5,7 +5,7 @@ Imports Tech.Drawing
 Imports Tech.Windows.Forms.StatusLed
 
 ''' <summary>
-''' One test a job of the Tech library, through the real controls on a shown form (Xvfb).
+''' One test for each control of the Tech library, through the real controls on a shown form (Xvfb).
 ''' </summary>
 Public Class ControlTests
     Private Shared Function Shown(ParamArray controls() As Control) As Form

@@ -6,7 +6,7 @@ Imports Tech.Drawing
 Imports Tech.Windows.Forms
 
 ''' <summary>
-''' The helpers (L12), the designer verbs on a design surface (L13), and the rules they rest on.
+''' The helpers, the designer verbs on a design surface, and the rules they rest on.
 ''' WizardControlDesigner can't be hosted here: Mono's ControlDesigner.AutoResizeHandles throws
 ''' NotImplementedException in its Initialize.
 ''' </summary>
